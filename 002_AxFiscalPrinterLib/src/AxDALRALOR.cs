@@ -2640,6 +2640,26 @@ namespace AxFiscalPrinterLib {
         }
         
         /// <summary>
+        /// Mono's AxHost throws NotSupportedException here before doing anything, so it never
+        /// calls AttachInterfaces; this does, and the control stays without a window of its own.
+        /// CreateSink is not called: Mono has no connection points, and the half-built
+        /// ConnectionPointCookie it would leave throws from its finalizer and ends the process.
+        /// </summary>
+        protected override void CreateHandle() {
+            try 
+            {
+                base.CreateHandle();
+            }
+            catch (System.NotSupportedException)
+            {
+                if ((this.ocx == null))
+                {
+                    this.AttachInterfaces();
+                }
+            }
+        }
+        
+        /// <summary>
         /// AxHost calls this override to subscribe to the control's events. Any exception is
         /// discarded, so a failure leaves no subscription and none of the public events below will
         /// fire.
@@ -2685,7 +2705,8 @@ namespace AxFiscalPrinterLib {
                 // If GetOcx returns an object that does not implement IFiscal, the cast throws,
                 // the exception is discarded and ocx stays null. Every member then throws
                 // InvalidActiveXStateException.
-                this.ocx = ((FiscalPrinterLib.IFiscal)(this.GetOcx()));
+                // Under Mono GetOcx is always null (no COM), so the class is made by ProgId instead.
+                this.ocx = ((FiscalPrinterLib.IFiscal)(this.GetOcx() ?? Microsoft.VisualBasic.Interaction.CreateObject("FiscalPrinterLib.DALRALOR")));
             }
             catch (System.Exception)
             {

@@ -73,21 +73,21 @@ Public Class clsUtilidades
   ''' Nothing or empty becomes a single space, not an empty string.
   ''' </summary>
   Public Function obtenerValorNoNulo(ByVal valor As Object) As Object
-    If valor Is Nothing Or valor = "" Then
+    If valor Is Nothing Or CStr(valor) = "" Then
       Return " "
     Else
       Return valor
     End If
   End Function
   Public Function obtenerFechaNoNulo(ByVal valor As Object) As Object
-    If valor Is Nothing Or valor = "" Then
+    If valor Is Nothing Or CStr(valor) = "" Then
       Return Date.Now
     Else
       Return valor
     End If
   End Function
   Public Function obtenerNumeroNoNulo(ByVal valor As Object) As Object
-    If valor Is Nothing Or valor = "" Then
+    If valor Is Nothing Or CStr(valor) = "" Then
       Return 0
     Else
       Return valor
