@@ -13,6 +13,8 @@ Public Class PruebasGestorFE
   Private ReadOnly formulario As New frmPrincipalWSfe
 
   Public Sub New()
+    ' frmPrincipal_Load puts the UI thread in es-AR before the program stores any ticket.
+    Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("es-AR")
     BaseDeDatos.Preparar()
     servidor.Start("http://localhost:8090/")
   End Sub
@@ -47,10 +49,12 @@ Public Class PruebasGestorFE
     Assert.Contains("20123456786", sso)
   End Sub
 
-  <Fact(Skip:="cuelga: en revisión")>
+  <Fact>
   Public Sub UnaFacturaPendienteRecibeCAEYSeEncuentra()
     Assert.Equal(0, PedirTicket())
     BaseDeDatos.CrearTablasBasicas()
+    ' The company's CUIT, the one in the test certificate, as the README has it set.
+    BaseDeDatos.Ejecutar("UPDATE configuracion_sistema SET cuit_empresa = 20123456786")
     Dim id As Long = BaseDeDatos.CrearFactura(1, Nothing, "activo")
     Try
       ' The steps Show and the first reloj tick take, without pumping a message loop.
