@@ -51,10 +51,10 @@ Public Class PruebasGestorFE
 
   <Fact>
   Public Sub UnaFacturaPendienteRecibeCAEYSeEncuentra()
-    Assert.Equal(0, PedirTicket())
-    BaseDeDatos.CrearTablasBasicas()
     ' The company's CUIT, the one in the test certificate, as the README has it set.
     BaseDeDatos.Ejecutar("UPDATE configuracion_sistema SET cuit_empresa = 20123456786")
+    Assert.Equal(0, PedirTicket())
+    BaseDeDatos.CrearTablasBasicas()
     Dim id As Long = BaseDeDatos.CrearFactura(1, Nothing, "activo")
     Try
       ' The steps Show and the first reloj tick take, without pumping a message loop.
