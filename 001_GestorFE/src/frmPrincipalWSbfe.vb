@@ -614,6 +614,7 @@ Public Class frmPrincipalWSbfe
                 clsTicketDeAccesoAFIP.setexpirationtime(ticketRequest.ExpirationTime)
                 clsTicketDeAccesoAFIP.setuniqueid(ticketRequest.UniqueId)
                 clsTicketDeAccesoAFIP.setnro_punto_venta(cboSucursales.Text)
+                clsTicketDeAccesoAFIP.setservicio(ticketRequest.Service)
                 clsTicketDeAccesoAFIP.guardarTA()
 
                 If clsTicketDeAccesoAFIP.getUltimoTA(CInt(cboSucursales.Text), DEFAULT_SERVICIO) Then

@@ -484,6 +484,7 @@ Public Class frmPrincipalWSbfeOLD
                 clsTicketDeAccesoAFIP.setexpirationtime(result.ExpirationTime)
                 clsTicketDeAccesoAFIP.setuniqueid(result.UniqueId)
                 clsTicketDeAccesoAFIP.setnro_punto_venta(cboSucursales.Text)
+                clsTicketDeAccesoAFIP.setservicio(result.Service)
                 clsTicketDeAccesoAFIP.guardarTA()
                 ' The ticket just stored under this point of sale is read back by point of sale
                 ' and service, so the form shows the stored values. If it cannot be read back,

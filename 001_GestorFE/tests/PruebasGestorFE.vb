@@ -6,6 +6,7 @@ Imports GestorFE
 ''' Runs frmPrincipalWSfe against the WSAA/WSFEv1 replacement from stubs/, hosted on the URLs of
 ''' the program's default settings, and the local database.
 ''' </summary>
+<Collection("AFIP")>
 Public Class PruebasGestorFE
   Implements IDisposable
 

@@ -1,0 +1,83 @@
+Imports System.Reflection
+Imports GestorFE
+
+''' <summary>
+''' The bonds invoice forms (FormularioPrincipal frmPrincipalWSbfe / frmPrincipalWSbfeOLD) against
+''' the WSAA/WSBFE replacement from stubs/ and the local database.
+''' </summary>
+<Collection("AFIP")>
+Public Class PruebasGestorFEbfe
+  Implements IDisposable
+
+  Private ReadOnly servidor As New AfipServer.Servidor(IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString() & ".xml"))
+
+  Public Sub New()
+    Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("es-AR")
+    BaseDeDatos.Preparar()
+    servidor.Start("http://localhost:8090/")
+    BaseDeDatos.Ejecutar("UPDATE configuracion_sistema SET cuit_empresa = 20123456786")
+  End Sub
+
+  Public Sub Dispose() Implements IDisposable.Dispose
+    servidor.Stop()
+  End Sub
+
+  Private Shared Function Privado(formulario As Object, nombre As String) As Object
+    Return formulario.GetType().GetField(nombre, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(formulario)
+  End Function
+
+  Private Shared Sub Ejecutar(formulario As Object, metodo As String)
+    formulario.GetType().GetMethod(metodo, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(formulario, {formulario, EventArgs.Empty})
+  End Sub
+
+  ''' <summary>The same option string obtenerTicketDeAcceso builds in both forms.</summary>
+  Private Shared Function PedirTicket(formulario As Object) As Integer
+    formulario.llenarSucursales()
+    Return formulario.Main(Split("-s wsbfe -c " & GetArchivoClavePrivada() & " -w " & GetURLWSAAWSDL() & " -v on", " "))
+  End Function
+
+  <Fact>
+  Public Sub UnaFacturaDeBonosPendienteRecibeCAEYSeEncuentra()
+    Using formulario As New frmPrincipalWSbfe
+      Assert.Equal(0, PedirTicket(formulario))
+      BaseDeDatos.CrearTablasBasicas()
+      ' WSBFE items carry the product's NCM code, unit of measure and IVA code.
+      BaseDeDatos.Ejecutar("INSERT INTO productos_unidades_de_medidas VALUES (@p0, '7') ON CONFLICT DO NOTHING", BaseDeDatos.ID_PRUEBA)
+      BaseDeDatos.Ejecutar("INSERT INTO productos (id_producto, cod_producto, des_producto, nomenclatura_ncm, fk_id_producto_unidad_de_medida) VALUES (@p0, 'T1', 'Torno', '84581100', @p0) ON CONFLICT DO NOTHING", BaseDeDatos.ID_PRUEBA)
+      BaseDeDatos.Ejecutar("INSERT INTO alicuotas_iva SELECT 5, 21 WHERE NOT EXISTS (SELECT 1 FROM alicuotas_iva WHERE imp_alicuota_iva = 21)")
+      Dim id As Long = BaseDeDatos.CrearFactura(1, Nothing, "activo")
+      BaseDeDatos.Ejecutar("INSERT INTO productos_x_items_comprobantes_ventas SELECT id_item_comprobante_venta, @p0 FROM items_comprobantes_ventas WHERE fk_id_comprobante_venta = @p1", BaseDeDatos.ID_PRUEBA, id)
+      Try
+        Ejecutar(formulario, "frmPrincipal_Load")
+        Ejecutar(formulario, "reloj_Tick")
+        Dim comprobante As New clsComprobante_Venta
+        comprobante.getComprobante_Venta(id)
+        Assert.Equal(1L, CLng(comprobante.getnro_comprobante_venta()))
+
+        Dim servicio = CType(Privado(formulario, "objWSBFE"), Wsbfe.Service)
+        Dim consulta As New Wsbfe.ClsBFEGetCMP With {.Punto_vta = 1, .Tipo_cbte = 1, .Cbte_nro = 1}
+        Dim respuesta = servicio.BFEGetCMP(Privado(formulario, "FEAuthRequest"), consulta)
+        Assert.Equal(0, respuesta.BFEErr.ErrCode)
+        Assert.Equal(id, respuesta.BFEResultGet.Id)
+        consulta.Cbte_nro = 2
+        Assert.Equal(1002, servicio.BFEGetCMP(Privado(formulario, "FEAuthRequest"), consulta).BFEErr.ErrCode)
+      Finally
+        BaseDeDatos.Ejecutar("DELETE FROM productos_x_items_comprobantes_ventas WHERE fk_id_producto = @p0", BaseDeDatos.ID_PRUEBA)
+        BaseDeDatos.BorrarFactura(id)
+      End Try
+    End Using
+  End Sub
+
+  <Fact>
+  Public Sub ElFormularioAnteriorGuardaYLeeSuTicketWsbfe()
+    Const CUANTOS As String = "SELECT count(*) FROM tickets_de_acceso_afip WHERE servicio = 'wsbfe'"
+    Dim antes As Long = CLng(BaseDeDatos.Ejecutar(CUANTOS))
+    Using formulario As New frmPrincipalWSbfeOLD
+      Assert.Equal(0, PedirTicket(formulario))
+      ' Stored under its service and read back by point of sale and service, the ticket starts
+      ' the polling timer.
+      Assert.Equal(antes + 1, CLng(BaseDeDatos.Ejecutar(CUANTOS)))
+      Assert.True(CType(Privado(formulario, "_reloj"), Windows.Forms.Timer).Enabled)
+    End Using
+  End Sub
+End Class
