@@ -1,12 +1,11 @@
 Imports System.Reflection
-Imports System.Windows.Forms
 Imports GestorFE
 
 ''' <summary>
-''' Runs frmPrincipalWSfe against the WSAA/WSFEv1 replacement from stubs/, hosted on the URLs of
-''' the program's default settings, and the local database.
+''' Runs the main forms (frmPrincipalWSfe and, as FormularioPrincipal can choose, the bonds forms
+''' frmPrincipalWSbfe / frmPrincipalWSbfeOLD) against the WSAA/WSFEv1/WSBFE replacement from
+''' stubs/, hosted on the URLs of the program's default settings, and the local database.
 ''' </summary>
-<Collection("AFIP")>
 Public Class PruebasGestorFE
   Implements IDisposable
 
@@ -18,6 +17,8 @@ Public Class PruebasGestorFE
     Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("es-AR")
     BaseDeDatos.Preparar()
     servidor.Start("http://localhost:8090/")
+    ' The company's CUIT, the one in the test certificate, as the README has it set.
+    BaseDeDatos.Ejecutar("UPDATE configuracion_sistema SET cuit_empresa = 20123456786")
   End Sub
 
   Public Sub Dispose() Implements IDisposable.Dispose
@@ -25,23 +26,23 @@ Public Class PruebasGestorFE
     servidor.Stop()
   End Sub
 
-  Private Function Privado(nombre As String) As Object
-    Return GetType(frmPrincipalWSfe).GetField(nombre, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(formulario)
+  Private Shared Function Privado(formulario As Object, nombre As String) As Object
+    Return formulario.GetType().GetField(nombre, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(formulario)
   End Function
 
-  Private Sub Ejecutar(metodo As String)
-    GetType(frmPrincipalWSfe).GetMethod(metodo, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(formulario, {formulario, EventArgs.Empty})
+  Private Shared Sub Ejecutar(formulario As Object, metodo As String)
+    formulario.GetType().GetMethod(metodo, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(formulario, {formulario, EventArgs.Empty})
   End Sub
 
-  ''' <summary>The same option string obtenerTicketDeAcceso builds.</summary>
-  Private Function PedirTicket() As Integer
+  ''' <summary>The same option string each form's obtenerTicketDeAcceso builds.</summary>
+  Private Shared Function PedirTicket(formulario As Object, servicio As String) As Integer
     formulario.llenarSucursales()
-    Return formulario.Main(Split("-s wsfe -c " & GetArchivoClavePrivada() & " -w " & GetURLWSAAWSDL() & " -v on", " "))
+    Return formulario.Main(Split("-s " & servicio & " -c " & GetArchivoClavePrivada() & " -w " & GetURLWSAAWSDL() & " -v on", " "))
   End Function
 
   <Fact>
   Public Sub ElTicketDelWSAAQuedaGuardado()
-    Assert.Equal(0, PedirTicket())
+    Assert.Equal(0, PedirTicket(formulario, "wsfe"))
 
     Dim ta As New clsTicketDeAccesoAFIP
     Assert.True(ta.getUltimoTA(1, "wsfe"))
@@ -52,24 +53,22 @@ Public Class PruebasGestorFE
 
   <Fact>
   Public Sub UnaFacturaPendienteRecibeCAEYSeEncuentra()
-    ' The company's CUIT, the one in the test certificate, as the README has it set.
-    BaseDeDatos.Ejecutar("UPDATE configuracion_sistema SET cuit_empresa = 20123456786")
-    Assert.Equal(0, PedirTicket())
+    Assert.Equal(0, PedirTicket(formulario, "wsfe"))
     BaseDeDatos.CrearTablasBasicas()
     Dim id As Long = BaseDeDatos.CrearFactura(1, Nothing, "activo")
     Try
       ' The steps Show and the first reloj tick take, without pumping a message loop.
-      Ejecutar("frmPrincipal_Load")
-      Ejecutar("reloj_Tick")
+      Ejecutar(formulario, "frmPrincipal_Load")
+      Ejecutar(formulario, "reloj_Tick")
       Dim comprobante As New clsComprobante_Venta
       comprobante.getComprobante_Venta(id)
       Assert.Equal(1L, CLng(comprobante.getnro_comprobante_venta()))
 
       Dim consulta As New wsfev1.FECompConsultaReq With {.PtoVta = 1, .CbteTipo = 1, .CbteNro = 1}
-      Dim respuesta = CType(Privado("objWSFEV1"), wsfev1.Service).FECompConsultar(Privado("FEAuthRequest"), consulta)
+      Dim respuesta = CType(Privado(formulario, "objWSFEV1"), wsfev1.Service).FECompConsultar(Privado(formulario, "FEAuthRequest"), consulta)
       Assert.Null(respuesta.Errors)
       consulta.CbteNro = 2
-      Assert.Equal(602, CType(Privado("objWSFEV1"), wsfev1.Service).FECompConsultar(Privado("FEAuthRequest"), consulta).Errors(0).Code)
+      Assert.Equal(602, CType(Privado(formulario, "objWSFEV1"), wsfev1.Service).FECompConsultar(Privado(formulario, "FEAuthRequest"), consulta).Errors(0).Code)
     Finally
       BaseDeDatos.BorrarFactura(id)
     End Try
@@ -80,5 +79,50 @@ Public Class PruebasGestorFE
     Assert.Equal("20123456786", getCUITValido("20-12345678-6"))
     Assert.Equal("", getCUITValido("20-12345678-5"))
     Assert.False(esCUITValido("2012345678"))
+  End Sub
+
+  <Fact>
+  Public Sub UnaFacturaDeBonosPendienteRecibeCAEYSeEncuentra()
+    Using formulario As New frmPrincipalWSbfe
+      Assert.Equal(0, PedirTicket(formulario, "wsbfe"))
+      BaseDeDatos.CrearTablasBasicas()
+      ' WSBFE items carry the product's NCM code, unit of measure and IVA code.
+      BaseDeDatos.Ejecutar("INSERT INTO productos_unidades_de_medidas VALUES (@p0, '7') ON CONFLICT DO NOTHING", BaseDeDatos.ID_PRUEBA)
+      BaseDeDatos.Ejecutar("INSERT INTO productos (id_producto, cod_producto, des_producto, nomenclatura_ncm, fk_id_producto_unidad_de_medida) VALUES (@p0, 'T1', 'Torno', '84581100', @p0) ON CONFLICT DO NOTHING", BaseDeDatos.ID_PRUEBA)
+      BaseDeDatos.Ejecutar("INSERT INTO alicuotas_iva SELECT 5, 21 WHERE NOT EXISTS (SELECT 1 FROM alicuotas_iva WHERE imp_alicuota_iva = 21)")
+      Dim id As Long = BaseDeDatos.CrearFactura(1, Nothing, "activo")
+      BaseDeDatos.Ejecutar("INSERT INTO productos_x_items_comprobantes_ventas SELECT id_item_comprobante_venta, @p0 FROM items_comprobantes_ventas WHERE fk_id_comprobante_venta = @p1", BaseDeDatos.ID_PRUEBA, id)
+      Try
+        Ejecutar(formulario, "frmPrincipal_Load")
+        Ejecutar(formulario, "reloj_Tick")
+        Dim comprobante As New clsComprobante_Venta
+        comprobante.getComprobante_Venta(id)
+        Assert.Equal(1L, CLng(comprobante.getnro_comprobante_venta()))
+
+        Dim servicio = CType(Privado(formulario, "objWSBFE"), Wsbfe.Service)
+        Dim consulta As New Wsbfe.ClsBFEGetCMP With {.Punto_vta = 1, .Tipo_cbte = 1, .Cbte_nro = 1}
+        Dim respuesta = servicio.BFEGetCMP(Privado(formulario, "FEAuthRequest"), consulta)
+        Assert.Equal(0, respuesta.BFEErr.ErrCode)
+        Assert.Equal(id, respuesta.BFEResultGet.Id)
+        consulta.Cbte_nro = 2
+        Assert.Equal(1002, servicio.BFEGetCMP(Privado(formulario, "FEAuthRequest"), consulta).BFEErr.ErrCode)
+      Finally
+        BaseDeDatos.Ejecutar("DELETE FROM productos_x_items_comprobantes_ventas WHERE fk_id_producto = @p0", BaseDeDatos.ID_PRUEBA)
+        BaseDeDatos.BorrarFactura(id)
+      End Try
+    End Using
+  End Sub
+
+  <Fact>
+  Public Sub ElFormularioAnteriorGuardaYLeeSuTicketWsbfe()
+    Const CUANTOS As String = "SELECT count(*) FROM tickets_de_acceso_afip WHERE servicio = 'wsbfe'"
+    Dim antes As Long = CLng(BaseDeDatos.Ejecutar(CUANTOS))
+    Using formulario As New frmPrincipalWSbfeOLD
+      Assert.Equal(0, PedirTicket(formulario, "wsbfe"))
+      ' Stored under its service and read back by point of sale and service, the ticket starts
+      ' the polling timer.
+      Assert.Equal(antes + 1, CLng(BaseDeDatos.Ejecutar(CUANTOS)))
+      Assert.True(CType(Privado(formulario, "_reloj"), Windows.Forms.Timer).Enabled)
+    End Using
   End Sub
 End Class
