@@ -125,4 +125,65 @@ Public Class PruebasGestorFE
       Assert.True(CType(Privado(formulario, "_reloj"), Windows.Forms.Timer).Enabled)
     End Using
   End Sub
+
+  <Fact>
+  Public Sub GuardarConservaElPuntoDeVentaEnLaConfiguracionDelUsuario()
+    ' The latest ticket on point of sale 1, so the start finds one; point of sale 2 to choose.
+    Assert.Equal(0, PedirTicket(formulario, "wsfe"))
+    BaseDeDatos.Ejecutar("INSERT INTO sucursales VALUES (@p0, 2, false, true, '') ON CONFLICT DO NOTHING", BaseDeDatos.ID_PRUEBA)
+    ' The user's settings file goes under a folder of this test's own.
+    Dim carpeta As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString())
+    Environment.SetEnvironmentVariable("XDG_DATA_HOME", carpeta)
+    Try
+      Assert.Equal("2", Arrancar("2"))
+      Dim usuario As New Xml.XmlDocument
+      usuario.Load(IO.Directory.GetFiles(carpeta, "user.config", IO.SearchOption.AllDirectories).Single())
+      Assert.Equal("2", usuario.CreateNavigator().Evaluate("string(//setting[@name='NroSucursal']/value)"))
+    Finally
+      Environment.SetEnvironmentVariable("XDG_DATA_HOME", Nothing)
+      If IO.Directory.Exists(carpeta) Then IO.Directory.Delete(carpeta, True)
+      BaseDeDatos.Ejecutar("DELETE FROM sucursales WHERE id_sucursal = @p0", BaseDeDatos.ID_PRUEBA)
+    End Try
+  End Sub
+
+  ''' <summary>
+  ''' Starts GestorFE.exe as the README does, under its own GestorFE.exe.config, in a domain of its
+  ''' own; see Arranque. Mono's settings provider finds that file through the entry assembly, so
+  ''' the program runs as one.
+  ''' </summary>
+  Private Shared Function Arrancar(nroSucursal As String) As String
+    Dim carpeta As String = AppDomain.CurrentDomain.BaseDirectory
+    Dim dominio = AppDomain.CreateDomain("GestorFE", Nothing, New AppDomainSetup With {.ApplicationBase = carpeta, .ConfigurationFile = IO.Path.Combine(carpeta, "GestorFE.exe.config")})
+    Try
+      Return CType(dominio.CreateInstanceFromAndUnwrap(GetType(Arranque).Assembly.Location, GetType(Arranque).FullName), Arranque).Ejecutar(nroSucursal)
+    Finally
+      AppDomain.Unload(dominio)
+    End Try
+  End Function
+
+  Public Class Arranque
+    Inherits MarshalByRefObject
+
+    ''' <summary>
+    ''' Runs the program's Main; once its message loop is idle after the main form's Load, chooses
+    ''' nroSucursal, presses Guardar, reads the point of sale the form shows and closes the program.
+    ''' </summary>
+    Public Function Ejecutar(nroSucursal As String) As String
+      Dim leido As String = Nothing
+      Dim libre As EventHandler = Nothing
+      libre =
+        Sub()
+          RemoveHandler Windows.Forms.Application.Idle, libre
+          Dim principal = Windows.Forms.Application.OpenForms(0)
+          Dim sucursales = CType(Privado(principal, "_cboSucursales"), Windows.Forms.ComboBox)
+          sucursales.Text = nroSucursal
+          PruebasGestorFE.Ejecutar(principal, "btnGuardar_Click")
+          leido = sucursales.Text
+          principal.Close()
+        End Sub
+      AddHandler Windows.Forms.Application.Idle, libre
+      AppDomain.CurrentDomain.ExecuteAssembly(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "GestorFE.exe"))
+      Return leido
+    End Function
+  End Class
 End Class
