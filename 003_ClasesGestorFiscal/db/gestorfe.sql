@@ -40,6 +40,7 @@ CREATE TABLE configuracion_sistema (
   cuenta_correo varchar(255),
   razon_social varchar(255),
   obs_presupuesto text,
+  frecuencia_actualizacion_tareas integer,
   cuit_empresa bigint,
   cbu_fce varchar(22)
 );

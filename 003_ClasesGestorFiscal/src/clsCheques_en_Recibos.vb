@@ -58,35 +58,36 @@ Public Class clsCheques_en_Recibos
     Public Function traerImporte_Cheques_en_Recibos_HastaFecha(Optional ByVal fechaHasta As String = "", Optional ByVal FiltroIDCaja As Long = 0) As Double
         conPostgreSQL = New ClasesConexionFiscal.clsConectarPostgreSQL
         conPostgreSQL.openConection()
+        Try
+            query = "SELECT SUM(c.imp_cheque) AS ""Importe"" "
+            query &= "FROM Cheques_en_Recibos AS cr, "
+            query &= "Cheques AS c, "
+            query &= "Recibos AS r "
+            query &= "WHERE cr.fk_id_recibo = r.id_recibo "
+            query &= "AND cr.fk_id_cheque = c.id_cheque "
+            query &= "AND c.estado_cheque = 'Activo' "
 
-        query = "SELECT SUM(c.imp_cheque) AS ""Importe"" "
-        query &= "FROM Cheques_en_Recibos AS cr, "
-        query &= "Cheques AS c, "
-        query &= "Recibos AS r "
-        query &= "WHERE cr.fk_id_recibo = r.id_recibo "
-        query &= "AND cr.fk_id_cheque = c.id_cheque "
-        query &= "AND c.estado_cheque = 'Activo' "
+            If FiltroIDCaja <> 0 Then
+                query &= "AND cr.fk_id_caja = " & FiltroIDCaja & " "
+            End If
 
-        If FiltroIDCaja <> 0 Then
-            query &= "AND cr.fk_id_caja = " & FiltroIDCaja & " "
-        End If
+            ' The cut-off is midnight at the start of fechaHasta, so receipts dated on that day are
+            ' left out.
+            fechaHasta = Format(CDate(fechaHasta), "yyyy-MM-dd") & " 00:00:00"
+            query &= "AND (r.fec_recibo < '" & fechaHasta & "') "
 
-        ' The cut-off is midnight at the start of fechaHasta, so receipts dated on that day are
-        ' left out.
-        fechaHasta = Format(CDate(fechaHasta), "yyyy-MM-dd") & " 00:00:00"
-        query &= "AND (r.fec_recibo < '" & fechaHasta & "') "
+            conPostgreSQL.consultas(query)
 
-        conPostgreSQL.consultas(query)
-
-        ' SUM over no matching rows still returns one row, holding NULL, and that value goes to
-        ' obtenerNumeroNoNulo. The 0 branch covers only a result with no rows.
-        If Not conPostgreSQL.estaVacio Then
-            traerImporte_Cheques_en_Recibos_HastaFecha = util.obtenerNumeroNoNulo(conPostgreSQL.getCampo("Importe"))
-        Else
-            traerImporte_Cheques_en_Recibos_HastaFecha = 0
-        End If
-
-        conPostgreSQL.closeConection()
+            ' SUM over no matching rows still returns one row, holding NULL, and that value goes to
+            ' obtenerNumeroNoNulo. The 0 branch covers only a result with no rows.
+            If Not conPostgreSQL.estaVacio Then
+                traerImporte_Cheques_en_Recibos_HastaFecha = util.obtenerNumeroNoNulo(conPostgreSQL.getCampo("Importe"))
+            Else
+                traerImporte_Cheques_en_Recibos_HastaFecha = 0
+            End If
+        Finally
+            conPostgreSQL.closeConection()
+        End Try
     End Function
 
     ''' <summary>
@@ -95,31 +96,32 @@ Public Class clsCheques_en_Recibos
     Public Function traerImporte_Cheques_en_Recibos_Activos_HastaFecha(Optional ByVal fechaHasta As String = "", Optional ByVal FiltroIDCaja As Long = 0) As Double
         conPostgreSQL = New ClasesConexionFiscal.clsConectarPostgreSQL
         conPostgreSQL.openConection()
+        Try
+            query = "SELECT SUM(c.imp_cheque) AS ""Importe"" "
+            query &= "FROM Cheques_en_Recibos AS cr, "
+            query &= "Cheques AS c, "
+            query &= "Recibos AS r "
+            query &= "WHERE cr.fk_id_recibo = r.id_recibo "
+            query &= "AND cr.fk_id_cheque = c.id_cheque "
+            query &= "AND c.estado_cheque = 'Activo' "
 
-        query = "SELECT SUM(c.imp_cheque) AS ""Importe"" "
-        query &= "FROM Cheques_en_Recibos AS cr, "
-        query &= "Cheques AS c, "
-        query &= "Recibos AS r "
-        query &= "WHERE cr.fk_id_recibo = r.id_recibo "
-        query &= "AND cr.fk_id_cheque = c.id_cheque "
-        query &= "AND c.estado_cheque = 'Activo' "
+            If FiltroIDCaja <> 0 Then
+                query &= "AND cr.fk_id_caja = " & FiltroIDCaja & " "
+            End If
 
-        If FiltroIDCaja <> 0 Then
-            query &= "AND cr.fk_id_caja = " & FiltroIDCaja & " "
-        End If
+            fechaHasta = Format(CDate(fechaHasta), "yyyy-MM-dd") & " 00:00:00"
+            query &= "AND (r.fec_recibo < '" & fechaHasta & "') "
 
-        fechaHasta = Format(CDate(fechaHasta), "yyyy-MM-dd") & " 00:00:00"
-        query &= "AND (r.fec_recibo < '" & fechaHasta & "') "
+            conPostgreSQL.consultas(query)
 
-        conPostgreSQL.consultas(query)
-
-        If Not conPostgreSQL.estaVacio Then
-            traerImporte_Cheques_en_Recibos_Activos_HastaFecha = util.obtenerNumeroNoNulo(conPostgreSQL.getCampo("Importe"))
-        Else
-            traerImporte_Cheques_en_Recibos_Activos_HastaFecha = 0
-        End If
-
-        conPostgreSQL.closeConection()
+            If Not conPostgreSQL.estaVacio Then
+                traerImporte_Cheques_en_Recibos_Activos_HastaFecha = util.obtenerNumeroNoNulo(conPostgreSQL.getCampo("Importe"))
+            Else
+                traerImporte_Cheques_en_Recibos_Activos_HastaFecha = 0
+            End If
+        Finally
+            conPostgreSQL.closeConection()
+        End Try
     End Function
 
     ''' <summary>

@@ -36,30 +36,32 @@ Public Class clsComprobante_Retencion
     Public Function guardarComprobante_Retencion() As Boolean
         conPostgreSQL = New ClasesConexionFiscal.clsConectarPostgreSQL
         conPostgreSQL.openConection()
+        Try
+            query = "INSERT INTO Comprobantes_Retenciones "
+            query &= "(fec_comprobante_retencion, "
+            query &= "fec_contab_comprobante_retencion, "
+            query &= "nro_comprobante_retencion, "
+            query &= "imp_comprobante_retencion, "
+            query &= "fk_id_tipo_comprobante_retencion, "
+            query &= "fk_id_cliente) "
+            ' Text values are quoted with every single quote doubled, so a number such as 12'A is sent
+            ' as '12''A' and stays one literal.
+            query &= "VALUES ('" & Replace(v_fec_comprobante_retencion, "'", "''") & "', "
+            query &= "'" & Replace(v_fec_contab_comprobante_retencion, "'", "''") & "', "
+            query &= "'" & Replace(v_nro_comprobante_retencion, "'", "''") & "', "
+            ' Numbers go in unquoted. CDbl and CLng throw on non-numeric text before the statement is
+            ' sent.
+            query &= CDbl(v_imp_comprobante_retencion).ToString(Globalization.CultureInfo.InvariantCulture) & ", "
+            query &= CLng(v_fk_id_tipo_comprobante_retencion) & ", "
+            query &= CLng(v_fk_id_cliente) & ") "
 
-        query = "INSERT INTO Comprobantes_Retenciones "
-        query &= "(fec_comprobante_retencion, "
-        query &= "fec_contab_comprobante_retencion, "
-        query &= "nro_comprobante_retencion, "
-        query &= "imp_comprobante_retencion, "
-        query &= "fk_id_tipo_comprobante_retencion, "
-        query &= "fk_id_cliente) "
-        ' Text values are quoted with every single quote doubled, so a number such as 12'A is sent
-        ' as '12''A' and stays one literal.
-        query &= "VALUES ('" & Replace(v_fec_comprobante_retencion, "'", "''") & "', "
-        query &= "'" & Replace(v_fec_contab_comprobante_retencion, "'", "''") & "', "
-        query &= "'" & Replace(v_nro_comprobante_retencion, "'", "''") & "', "
-        ' Numbers go in unquoted. CDbl and CLng throw on non-numeric text before the statement is
-        ' sent.
-        query &= CDbl(v_imp_comprobante_retencion) & ", "
-        query &= CLng(v_fk_id_tipo_comprobante_retencion) & ", "
-        query &= CLng(v_fk_id_cliente) & ") "
-
-        ' The result is whatever insercion reports. The connection is closed once insercion
-        ' returns.
-        guardarComprobante_Retencion = False
-        guardarComprobante_Retencion = conPostgreSQL.insercion(query)
-        conPostgreSQL.closeConection()
+            ' The result is whatever insercion reports. The connection is closed once insercion
+            ' returns.
+            guardarComprobante_Retencion = False
+            guardarComprobante_Retencion = conPostgreSQL.insercion(query)
+        Finally
+            conPostgreSQL.closeConection()
+        End Try
     End Function
 
     ''' <summary>
@@ -70,16 +72,19 @@ Public Class clsComprobante_Retencion
     Public Sub actualizarComprobante_Retencion(ByVal idComprobante_Retencion As Long)
         conPostgreSQL = New ClasesConexionFiscal.clsConectarPostgreSQL
         conPostgreSQL.openConection()
-        query = "UPDATE Comprobantes_Retenciones "
-        query &= "SET fec_comprobante_retencion = '" & Replace(v_fec_comprobante_retencion, "'", "''") & "', "
-        query &= "fec_contab_comprobante_retencion = '" & Replace(v_fec_contab_comprobante_retencion, "'", "''") & "', "
-        query &= "nro_comprobante_retencion = '" & Replace(v_nro_comprobante_retencion, "'", "''") & "', "
-        query &= "imp_comprobante_retencion = " & CDbl(v_imp_comprobante_retencion) & ", "
-        query &= "fk_id_cliente = " & CLng(v_fk_id_cliente) & ", "
-        query &= "fk_id_tipo_comprobante_retencion = " & CLng(v_fk_id_tipo_comprobante_retencion) & " "
-        query &= "WHERE (id_comprobante_retencion = " & idComprobante_Retencion & ")"
-        conPostgreSQL.actualizacion(query)
-        conPostgreSQL.closeConection()
+        Try
+            query = "UPDATE Comprobantes_Retenciones "
+            query &= "SET fec_comprobante_retencion = '" & Replace(v_fec_comprobante_retencion, "'", "''") & "', "
+            query &= "fec_contab_comprobante_retencion = '" & Replace(v_fec_contab_comprobante_retencion, "'", "''") & "', "
+            query &= "nro_comprobante_retencion = '" & Replace(v_nro_comprobante_retencion, "'", "''") & "', "
+            query &= "imp_comprobante_retencion = " & CDbl(v_imp_comprobante_retencion).ToString(Globalization.CultureInfo.InvariantCulture) & ", "
+            query &= "fk_id_cliente = " & CLng(v_fk_id_cliente) & ", "
+            query &= "fk_id_tipo_comprobante_retencion = " & CLng(v_fk_id_tipo_comprobante_retencion) & " "
+            query &= "WHERE (id_comprobante_retencion = " & idComprobante_Retencion & ")"
+            conPostgreSQL.actualizacion(query)
+        Finally
+            conPostgreSQL.closeConection()
+        End Try
     End Sub
 
     Public Function getMensajedeError() As String

@@ -145,41 +145,44 @@ Public Class clsConfiguracionSistema
     Public Sub actualizarConfiguracion_Sistema()
         conPostgreSQL = New ClasesConexionFiscal.clsConectarPostgreSQL()
         conPostgreSQL.openConection()
-        query = "UPDATE configuracion_sistema "
-        ' Doubling single quotes keeps a value containing an apostrophe inside its literal:
-        ' it's is written as 'it''s'.
-        query = query & "SET imprime_membrete_en_reportes = '" & Replace(v_imprime_membrete_en_reportes, "'", "''") & "', "
-        query = query & "servidor_smtp = '" & Replace(v_servidor_smtp, "'", "''") & "', "
-        query = query & "autentificacion_requerida_smtp = '" & Replace(v_autentificacion_requerida_smtp, "'", "''") & "',  "
-        query = query & "nombre_cuenta_smtp = '" & Replace(v_nombre_cuenta_smtp, "'", "''") & "',  "
-        query = query & "contrasena_smtp = '" & Replace(v_contrasena_smtp, "'", "''") & "', "
-        query = query & "cuenta_correo = '" & Replace(v_cuenta_correo, "'", "''") & "', "
-        query = query & "razon_social = '" & Replace(v_razon_social, "'", "''") & "', "
-        query = query & "obs_presupuesto = '" & Replace(v_obs_presupuesto, "'", "''") & "', "
-        ' Numeric settings go in unquoted as Integer text. CInt rounds halves to the even
-        ' number, so "2.5" is stored as 2 and "3.5" as 4. Text outside the Int32 range throws
-        ' OverflowException, and non-numeric text throws InvalidCastException.
-        query = query & "espacio_comprobante_venta_b = " & CInt(v_espacio_comprobante_venta_b) & ", "
-        query = query & "espacio_comprobante_venta_a = " & CInt(v_espacio_comprobante_venta_a) & ", "
-        query = query & "nro_suc_factura = " & CInt(v_nro_suc_factura) & ", "
-        query = query & "nro_suc_remito = " & CInt(v_nro_suc_remito) & ", "
-        query = query & "nro_suc_pago = " & CInt(v_nro_suc_pago) & ", "
-        query = query & "nro_suc_recibo = " & CInt(v_nro_suc_recibo) & ", "
-        ' Only this field keeps decimals, because it uses CDbl rather than CInt. Concatenating
-        ' a Double formats it with the current culture of the running thread, so the number
-        ' text placed in the SQL follows that culture's decimal separator.
-        query = query & "diferencia_valida = " & CDbl(v_diferencia_valida) & ", "
-        query = query & "cant_copias_factura = " & CInt(v_cant_copias_factura) & ", "
-        query = query & "cant_copias_remito = " & CInt(v_cant_copias_remito) & ", "
-        query = query & "cant_copias_pago = " & CInt(v_cant_copias_pago) & ", "
-        query = query & "cant_copias_recibo = " & CInt(v_cant_copias_recibo) & " "
-        ' Only the row with id 1 is written. If that row does not exist, the UPDATE affects
-        ' zero rows and nothing is saved. The get methods select without a WHERE clause and
-        ' read the current row of the result, so both sides assume the table holds that one
-        ' row.
-        query = query & "WHERE id_configuracion_sistema = 1 "
-        conPostgreSQL.actualizacion(query)
-        conPostgreSQL.closeConection()
+        Try
+            query = "UPDATE configuracion_sistema "
+            ' Doubling single quotes keeps a value containing an apostrophe inside its literal:
+            ' it's is written as 'it''s'.
+            query = query & "SET imprime_membrete_en_reportes = '" & Replace(v_imprime_membrete_en_reportes, "'", "''") & "', "
+            query = query & "servidor_smtp = '" & Replace(v_servidor_smtp, "'", "''") & "', "
+            query = query & "autentificacion_requerida_smtp = '" & Replace(v_autentificacion_requerida_smtp, "'", "''") & "',  "
+            query = query & "nombre_cuenta_smtp = '" & Replace(v_nombre_cuenta_smtp, "'", "''") & "',  "
+            query = query & "contrasena_smtp = '" & Replace(v_contrasena_smtp, "'", "''") & "', "
+            query = query & "cuenta_correo = '" & Replace(v_cuenta_correo, "'", "''") & "', "
+            query = query & "razon_social = '" & Replace(v_razon_social, "'", "''") & "', "
+            query = query & "obs_presupuesto = '" & Replace(v_obs_presupuesto, "'", "''") & "', "
+            ' Numeric settings go in unquoted as Integer text. CInt rounds halves to the even
+            ' number, so "2.5" is stored as 2 and "3.5" as 4. Text outside the Int32 range throws
+            ' OverflowException, and non-numeric text throws InvalidCastException.
+            query = query & "espacio_comprobante_venta_b = " & CInt(v_espacio_comprobante_venta_b) & ", "
+            query = query & "espacio_comprobante_venta_a = " & CInt(v_espacio_comprobante_venta_a) & ", "
+            query = query & "nro_suc_factura = " & CInt(v_nro_suc_factura) & ", "
+            query = query & "nro_suc_remito = " & CInt(v_nro_suc_remito) & ", "
+            query = query & "nro_suc_pago = " & CInt(v_nro_suc_pago) & ", "
+            query = query & "nro_suc_recibo = " & CInt(v_nro_suc_recibo) & ", "
+            ' Only this field keeps decimals, because it uses CDbl rather than CInt. The text is
+            ' parsed with the current culture and written with a point, as SQL expects it.
+            query = query & "diferencia_valida = " & CDbl(v_diferencia_valida).ToString(Globalization.CultureInfo.InvariantCulture) & ", "
+            query = query & "cant_copias_factura = " & CInt(v_cant_copias_factura) & ", "
+            query = query & "cant_copias_remito = " & CInt(v_cant_copias_remito) & ", "
+            query = query & "cant_copias_pago = " & CInt(v_cant_copias_pago) & ", "
+            query = query & "cant_copias_recibo = " & CInt(v_cant_copias_recibo) & ", "
+            query = query & "frecuencia_actualizacion_tareas = " & CInt(v_frecuencia_actualizacion_tareas) & " "
+            ' Only the row with id 1 is written. If that row does not exist, the UPDATE affects
+            ' zero rows and nothing is saved. The get methods select without a WHERE clause and
+            ' read the current row of the result, so both sides assume the table holds that one
+            ' row.
+            query = query & "WHERE id_configuracion_sistema = 1 "
+            conPostgreSQL.actualizacion(query)
+        Finally
+            conPostgreSQL.closeConection()
+        End Try
     End Sub
 
     ''' <summary>

@@ -17,37 +17,36 @@ Public Class clsEfectivo_Medio_De_Pago
     Private v_fk_id_moneda As String
     Private v_des_moneda As String
 
-    ''' <summary>
-    ''' v_des_moneda is not cleared, so it still holds the last loaded currency name.
-    ''' </summary>
     Sub nuevoEfectivo_Medio_de_Pago()
         v_id_efectivo_medio_de_pago = ""
         v_imp_efectivo_medio_de_pago = ""
         v_imp_equivalente_peso = ""
         v_fk_id_moneda = ""
+        v_des_moneda = ""
     End Sub
 
     Function guardarEfectivo_Medio_de_Pago() As Boolean
 
         conPostgreSQL = New clsConectarPostgreSQL
         conPostgreSQL.openConection()
+        Try
+            ' The id column is not written, and a save never updates v_id_efectivo_medio_de_pago.
+            query = "INSERT INTO Efectivo_Medio_de_Pago "
+            query = query & "(imp_efectivo_medio_de_pago, "
+            query = query & "imp_equivalente_peso, "
+            query = query & "fk_id_moneda) "
 
-        ' The id column is not written, and a save never updates v_id_efectivo_medio_de_pago.
-        query = "INSERT INTO Efectivo_Medio_de_Pago "
-        query = query & "(imp_efectivo_medio_de_pago, "
-        query = query & "imp_equivalente_peso, "
-        query = query & "fk_id_moneda) "
+            ' The setters take text, so conversion happens only here. An empty or non-numeric amount
+            ' or currency id, as left by nuevoEfectivo_Medio_de_Pago, makes CDbl or CLng throw before
+            ' anything is inserted.
+            query = query & "VALUES (" & CDbl(v_imp_efectivo_medio_de_pago).ToString(Globalization.CultureInfo.InvariantCulture) & ", "
+            query = query & CDbl(v_imp_equivalente_peso).ToString(Globalization.CultureInfo.InvariantCulture) & ", "
+            query = query & CLng(v_fk_id_moneda) & ") "
 
-        ' The setters take text, so conversion happens only here. An empty or non-numeric amount
-        ' or currency id, as left by nuevoEfectivo_Medio_de_Pago, makes CDbl or CLng throw before
-        ' anything is inserted.
-        query = query & "VALUES (" & CDbl(v_imp_efectivo_medio_de_pago) & ", "
-        query = query & CDbl(v_imp_equivalente_peso) & ", "
-        query = query & CLng(v_fk_id_moneda) & ") "
-
-        guardarEfectivo_Medio_de_Pago = conPostgreSQL.insercion(query)
-
-        conPostgreSQL.closeConection()
+            guardarEfectivo_Medio_de_Pago = conPostgreSQL.insercion(query)
+        Finally
+            conPostgreSQL.closeConection()
+        End Try
     End Function
 
     Sub limpiarMensajedeError()

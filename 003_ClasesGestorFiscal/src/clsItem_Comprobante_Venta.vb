@@ -39,6 +39,7 @@ Public Class clsItem_Comprobante_Venta
         v_fk_id_cuenta_imputacion_item_venta = ""
         v_porc_iva_item_comprobante_venta = ""
         v_porc_desc_item_comprobante_venta = ""
+        v_des_cuenta_imputacion_item_venta = ""
 
     End Sub
 
@@ -51,28 +52,29 @@ Public Class clsItem_Comprobante_Venta
         conPostgreSQL = New clsConectarPostgreSQL()
 
         conPostgreSQL.openConection()
+        Try
+            ' id_item_comprobante_venta is not in the column list, so the table's default supplies it.
+            query = "INSERT INTO Items_Comprobantes_Ventas "
+            query = query + "(can_item_comprobante_venta, "
+            query = query + "porc_iva_item_comprobante_venta, "
+            query = query + "imp_neto_item_comprobante_venta, "
+            query = query + "imp_int_item_comprobante_venta, "
+            query = query + "porc_desc_item_comprobante_venta, "
+            query = query + "fk_id_comprobante_venta, "
+            query = query + "fk_id_cuenta_imputacion_item_venta) "
+            ' The values must stay in the same order as the column list above.
+            query = query + "VALUES (" & CDbl(v_can_item_comprobante_venta).ToString(Globalization.CultureInfo.InvariantCulture) & ", "
+            query = query + "" & CDbl(v_porc_iva_item_comprobante_venta).ToString(Globalization.CultureInfo.InvariantCulture) & ", "
+            query = query + "" & CDbl(v_imp_neto_item_comprobante_venta).ToString(Globalization.CultureInfo.InvariantCulture) & ", "
+            query = query + "" & CDbl(v_imp_int_item_comprobante_venta).ToString(Globalization.CultureInfo.InvariantCulture) & ", "
+            query = query + "" & CDbl(v_porc_desc_item_comprobante_venta).ToString(Globalization.CultureInfo.InvariantCulture) & ", "
+            query = query + "" & CLng(v_fk_id_comprobante_venta) & ", "
+            query = query + "" & CLng(v_fk_id_cuenta_imputacion_item_venta) & ") "
 
-        ' id_item_comprobante_venta is not in the column list, so the table's default supplies it.
-        query = "INSERT INTO Items_Comprobantes_Ventas "
-        query = query + "(can_item_comprobante_venta, "
-        query = query + "porc_iva_item_comprobante_venta, "
-        query = query + "imp_neto_item_comprobante_venta, "
-        query = query + "imp_int_item_comprobante_venta, "
-        query = query + "porc_desc_item_comprobante_venta, "
-        query = query + "fk_id_comprobante_venta, "
-        query = query + "fk_id_cuenta_imputacion_item_venta) "
-        ' The values must stay in the same order as the column list above.
-        query = query + "VALUES (" & CDbl(v_can_item_comprobante_venta) & ", "
-        query = query + "" & CDbl(v_porc_iva_item_comprobante_venta) & ", "
-        query = query + "" & CDbl(v_imp_neto_item_comprobante_venta) & ", "
-        query = query + "" & CDbl(v_imp_int_item_comprobante_venta) & ", "
-        query = query + "" & CDbl(v_porc_desc_item_comprobante_venta) & ", "
-        query = query + "" & CLng(v_fk_id_comprobante_venta) & ", "
-        query = query + "" & CLng(v_fk_id_cuenta_imputacion_item_venta) & ") "
-
-        guardarItem_Comprobante_Venta = conPostgreSQL.insercion(query)
-
-        conPostgreSQL.closeConection()
+            guardarItem_Comprobante_Venta = conPostgreSQL.insercion(query)
+        Finally
+            conPostgreSQL.closeConection()
+        End Try
 
     End Function
 
@@ -275,10 +277,6 @@ Public Class clsItem_Comprobante_Venta
     Function getfk_id_cuenta_imputacion_item_venta() As Long
         getfk_id_cuenta_imputacion_item_venta = v_fk_id_cuenta_imputacion_item_venta
     End Function
-    ''' <summary>
-    ''' nuevoItem_Comprobante_Venta does not clear this field, so it keeps the last loaded
-    ''' description.
-    ''' </summary>
     Function getdes_cuenta_imputacion_item_venta() As String
         getdes_cuenta_imputacion_item_venta = v_des_cuenta_imputacion_item_venta
     End Function

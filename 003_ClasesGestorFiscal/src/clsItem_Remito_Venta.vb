@@ -29,17 +29,18 @@ Public Class clsItem_Remito_Venta
         conPostgreSQL = New clsConectarPostgreSQL()
 
         conPostgreSQL.openConection()
+        Try
+            ' id_item_remito_venta is left to the table's default.
+            query = "INSERT INTO Items_Remitos_Ventas "
+            query = query + "(can_item_remito_venta, "
+            query = query + "fk_id_remito_venta) "
+            query = query + "VALUES (" & CDbl(v_can_item_remito_venta).ToString(Globalization.CultureInfo.InvariantCulture) & ", "
+            query = query + "" & CLng(v_fk_id_remito_venta) & ") "
 
-        ' id_item_remito_venta is left to the table's default.
-        query = "INSERT INTO Items_Remitos_Ventas "
-        query = query + "(can_item_remito_venta, "
-        query = query + "fk_id_remito_venta) "
-        query = query + "VALUES (" & CDbl(v_can_item_remito_venta) & ", "
-        query = query + "" & CLng(v_fk_id_remito_venta) & ") "
-
-        guardarItem_Remito_Venta = conPostgreSQL.insercion(query)
-
-        conPostgreSQL.closeConection()
+            guardarItem_Remito_Venta = conPostgreSQL.insercion(query)
+        Finally
+            conPostgreSQL.closeConection()
+        End Try
 
     End Function
 

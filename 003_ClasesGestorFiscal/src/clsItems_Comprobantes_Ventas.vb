@@ -29,91 +29,92 @@ Public Class clsItems_Comprobantes_Ventas
 
         conPostgreSQL = New clsConectarPostgreSQL
         conPostgreSQL.openConection()
+        Try
+            ' Quoted aliases keep case and accents. The DataSet columns are named exactly "Código",
+            ' "Nomenclatura NCM" and so on.
+            query = "SELECT icv.id_item_comprobante_venta AS """ & "ID" & """, "
+            query = query & "icv.can_item_comprobante_venta AS """ & "Cantidad" & """, "
+            query = query & "icv.porc_iva_item_comprobante_venta AS """ & "IVA" & """, "
+            query = query & "icv.imp_neto_item_comprobante_venta AS """ & "Neto" & """, "
+            query = query & "icv.imp_int_item_comprobante_venta AS """ & "ImpInt" & """, "
+            query = query & "icv.porc_desc_item_comprobante_venta AS """ & "DescRec" & """, "
 
-        ' Quoted aliases keep case and accents. The DataSet columns are named exactly "Código",
-        ' "Nomenclatura NCM" and so on.
-        query = "SELECT icv.id_item_comprobante_venta AS """ & "ID" & """, "
-        query = query & "icv.can_item_comprobante_venta AS """ & "Cantidad" & """, "
-        query = query & "icv.porc_iva_item_comprobante_venta AS """ & "IVA" & """, "
-        query = query & "icv.imp_neto_item_comprobante_venta AS """ & "Neto" & """, "
-        query = query & "icv.imp_int_item_comprobante_venta AS """ & "ImpInt" & """, "
-        query = query & "icv.porc_desc_item_comprobante_venta AS """ & "DescRec" & """, "
 
+            ' Each lookup is a scalar subquery. PostgreSQL raises an error if an item links to more
+            ' than one product or concept. COALESCE turns a missing link into ''.
+            query = query & "COALESCE("
+            query = query & "( SELECT con.des_concepto_venta "
+            query = query & "FROM conceptos_x_items_comprobantes_ventas cxit, "
+            query = query & "conceptos_ventas con "
+            query = query & "WHERE icv.id_item_comprobante_venta = cxit.fk_id_item_comprobante_venta "
+            query = query & "AND cxit.fk_id_concepto_venta = con.id_concepto_venta)"
+            query = query & ",'') AS """ & "Concepto" & """, "
 
-        ' Each lookup is a scalar subquery. PostgreSQL raises an error if an item links to more
-        ' than one product or concept. COALESCE turns a missing link into ''.
-        query = query & "COALESCE("
-        query = query & "( SELECT con.des_concepto_venta "
-        query = query & "FROM conceptos_x_items_comprobantes_ventas cxit, "
-        query = query & "conceptos_ventas con "
-        query = query & "WHERE icv.id_item_comprobante_venta = cxit.fk_id_item_comprobante_venta "
-        query = query & "AND cxit.fk_id_concepto_venta = con.id_concepto_venta)"
-        query = query & ",'') AS """ & "Concepto" & """, "
+            query = query & "COALESCE("
+            query = query & "(SELECT p.des_producto "
+            query = query & "FROM productos_x_items_comprobantes_ventas picv, productos p "
+            query = query & "WHERE icv.id_item_comprobante_venta = picv.fk_id_item_comprobante_venta "
+            query = query & "AND picv.fk_id_producto = p.id_producto) "
+            query = query & ",'') AS """ & "Detalle" & """, "
 
-        query = query & "COALESCE("
-        query = query & "(SELECT p.des_producto "
-        query = query & "FROM productos_x_items_comprobantes_ventas picv, productos p "
-        query = query & "WHERE icv.id_item_comprobante_venta = picv.fk_id_item_comprobante_venta "
-        query = query & "AND picv.fk_id_producto = p.id_producto) "
-        query = query & ",'') AS """ & "Detalle" & """, "
+            query = query & "COALESCE("
+            query = query & "(SELECT p.cod_producto "
+            query = query & "FROM productos_x_items_comprobantes_ventas picv, productos p "
+            query = query & "WHERE icv.id_item_comprobante_venta = picv.fk_id_item_comprobante_venta "
+            query = query & "AND picv.fk_id_producto = p.id_producto) "
+            query = query & ",'') AS """ & "Código" & """, "
 
-        query = query & "COALESCE("
-        query = query & "(SELECT p.cod_producto "
-        query = query & "FROM productos_x_items_comprobantes_ventas picv, productos p "
-        query = query & "WHERE icv.id_item_comprobante_venta = picv.fk_id_item_comprobante_venta "
-        query = query & "AND picv.fk_id_producto = p.id_producto) "
-        query = query & ",'') AS """ & "Código" & """, "
+            query = query & "COALESCE("
+            query = query & "(SELECT pr.des_producto_rubro "
+            query = query & "FROM productos_x_items_comprobantes_ventas picv, productos p, productos_rubros pr  "
+            query = query & "WHERE icv.id_item_comprobante_venta = picv.fk_id_item_comprobante_venta "
+            query = query & "AND p.fk_id_producto_rubro = pr.id_producto_rubro "
+            query = query & "AND picv.fk_id_producto = p.id_producto) "
+            query = query & ",'') AS """ & "Rubro" & """, "
 
-        query = query & "COALESCE("
-        query = query & "(SELECT pr.des_producto_rubro "
-        query = query & "FROM productos_x_items_comprobantes_ventas picv, productos p, productos_rubros pr  "
-        query = query & "WHERE icv.id_item_comprobante_venta = picv.fk_id_item_comprobante_venta "
-        query = query & "AND p.fk_id_producto_rubro = pr.id_producto_rubro "
-        query = query & "AND picv.fk_id_producto = p.id_producto) "
-        query = query & ",'') AS """ & "Rubro" & """, "
+            query = query & "COALESCE("
+            query = query & "(SELECT pm.des_producto_marca "
+            query = query & "FROM productos_x_items_comprobantes_ventas picv, productos p, productos_marcas pm "
+            query = query & "WHERE icv.id_item_comprobante_venta = picv.fk_id_item_comprobante_venta "
+            query = query & "AND p.fk_id_producto_marca = pm.id_producto_marca "
+            query = query & "AND picv.fk_id_producto = p.id_producto) "
+            query = query & ",'') AS """ & "Marca" & """, "
 
-        query = query & "COALESCE("
-        query = query & "(SELECT pm.des_producto_marca "
-        query = query & "FROM productos_x_items_comprobantes_ventas picv, productos p, productos_marcas pm "
-        query = query & "WHERE icv.id_item_comprobante_venta = picv.fk_id_item_comprobante_venta "
-        query = query & "AND p.fk_id_producto_marca = pm.id_producto_marca "
-        query = query & "AND picv.fk_id_producto = p.id_producto) "
-        query = query & ",'') AS """ & "Marca" & """, "
+            query = query & "COALESCE("
+            query = query & "(SELECT p.pre_producto "
+            query = query & "FROM productos_x_items_comprobantes_ventas picv, productos p "
+            query = query & "WHERE icv.id_item_comprobante_venta = picv.fk_id_item_comprobante_venta "
+            query = query & "AND picv.fk_id_producto = p.id_producto) "
+            query = query & ",'') AS """ & "Presentación" & """, "
 
-        query = query & "COALESCE("
-        query = query & "(SELECT p.pre_producto "
-        query = query & "FROM productos_x_items_comprobantes_ventas picv, productos p "
-        query = query & "WHERE icv.id_item_comprobante_venta = picv.fk_id_item_comprobante_venta "
-        query = query & "AND picv.fk_id_producto = p.id_producto) "
-        query = query & ",'') AS """ & "Presentación" & """, "
+            query = query & "COALESCE("
+            query = query & "(SELECT p.nomenclatura_ncm "
+            query = query & "FROM productos_x_items_comprobantes_ventas picv, productos p "
+            query = query & "WHERE icv.id_item_comprobante_venta = picv.fk_id_item_comprobante_venta "
+            query = query & "AND picv.fk_id_producto = p.id_producto) "
+            query = query & ",'') AS """ & "Nomenclatura NCM" & """, "
 
-        query = query & "COALESCE("
-        query = query & "(SELECT p.nomenclatura_ncm "
-        query = query & "FROM productos_x_items_comprobantes_ventas picv, productos p "
-        query = query & "WHERE icv.id_item_comprobante_venta = picv.fk_id_item_comprobante_venta "
-        query = query & "AND picv.fk_id_producto = p.id_producto) "
-        query = query & ",'') AS """ & "Nomenclatura NCM" & """, "
+            query = query & "COALESCE("
+            query = query & "(SELECT pum.cod_producto_unidad_de_medida "
+            query = query & "FROM productos_x_items_comprobantes_ventas picv, productos p, productos_unidades_de_medidas pum  "
+            query = query & "WHERE icv.id_item_comprobante_venta = picv.fk_id_item_comprobante_venta "
+            query = query & "AND p.fk_id_producto_unidad_de_medida = pum.id_producto_unidad_de_medida "
+            query = query & "AND picv.fk_id_producto = p.id_producto) "
+            query = query & ",'') AS """ & "CodUnidadMedida" & """, "
 
-        query = query & "COALESCE("
-        query = query & "(SELECT pum.cod_producto_unidad_de_medida "
-        query = query & "FROM productos_x_items_comprobantes_ventas picv, productos p, productos_unidades_de_medidas pum  "
-        query = query & "WHERE icv.id_item_comprobante_venta = picv.fk_id_item_comprobante_venta "
-        query = query & "AND p.fk_id_producto_unidad_de_medida = pum.id_producto_unidad_de_medida "
-        query = query & "AND picv.fk_id_producto = p.id_producto) "
-        query = query & ",'') AS """ & "CodUnidadMedida" & """, "
+            ' There is no COALESCE, so CodIva is NULL when no alicuota has this rate. The rate is
+            ' matched by value, so two alicuotas with the same rate make the query fail.
+            query = query & "(SELECT ai.cod_alicuota_iva FROM alicuotas_iva AS ai "
+            query = query & "WHERE ai.imp_alicuota_iva = icv.porc_iva_item_comprobante_venta) "
+            query = query & "AS """ & "CodIva" & """ "
 
-        ' There is no COALESCE, so CodIva is NULL when no alicuota has this rate. The rate is
-        ' matched by value, so two alicuotas with the same rate make the query fail.
-        query = query & "(SELECT ai.cod_alicuota_iva FROM alicuotas_iva AS ai "
-        query = query & "WHERE ai.imp_alicuota_iva = icv.porc_iva_item_comprobante_venta) "
-        query = query & "AS """ & "CodIva" & """ "
+            query = query & "FROM Items_Comprobantes_Ventas AS icv "
+            query = query & "WHERE icv.fk_id_comprobante_venta = " & idComprobanteVenta & " "
 
-        query = query & "FROM Items_Comprobantes_Ventas AS icv "
-        query = query & "WHERE icv.fk_id_comprobante_venta = " & idComprobanteVenta & " "
-
-        getItems_Comprobantes_Ventas_DataSet = conPostgreSQL.consultas_DataSet(query)
-
-        conPostgreSQL.closeConection()
+            getItems_Comprobantes_Ventas_DataSet = conPostgreSQL.consultas_DataSet(query)
+        Finally
+            conPostgreSQL.closeConection()
+        End Try
 
     End Function
 

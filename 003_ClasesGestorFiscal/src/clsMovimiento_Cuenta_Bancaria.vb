@@ -49,7 +49,7 @@ Public Class clsMovimiento_Cuenta_Bancaria
         ' The date goes in without escaping and relies on setfec having reformatted it as
         ' yyyy-MM-dd HH:mm:ss.
         query &= "'" & v_fec_movimiento_cuenta_bancaria & "', "
-        query &= "" & CDbl(v_imp_movimiento_cuenta_bancaria) & ") "
+        query &= "" & CDbl(v_imp_movimiento_cuenta_bancaria).ToString(Globalization.CultureInfo.InvariantCulture) & ") "
         Dim salida As Boolean
         salida = conPostgreSQL.insercion(query)
         conPostgreSQL.closeConection()
@@ -67,7 +67,7 @@ Public Class clsMovimiento_Cuenta_Bancaria
         conPostgreSQL.openConection()
         query = "UPDATE Movimientos_Cuentas_Bancarias "
         query &= "SET nro_movimiento_cuenta_bancaria = '" & Replace(v_nro_movimiento_cuenta_bancaria, "'", "''") & "', "
-        query &= "imp_movimiento_cuenta_bancaria = " & CDbl(v_imp_movimiento_cuenta_bancaria) & ", "
+        query &= "imp_movimiento_cuenta_bancaria = " & CDbl(v_imp_movimiento_cuenta_bancaria).ToString(Globalization.CultureInfo.InvariantCulture) & ", "
         query &= "obs_movimiento_cuenta_bancaria = '" & Replace(v_obs_movimiento_cuenta_bancaria, "'", "''") & "', "
         query &= "fec_movimiento_cuenta_bancaria = '" & v_fec_movimiento_cuenta_bancaria & "' "
         query &= "WHERE (id_movimiento_cuenta_bancaria = " & idMovimientoCuentaBancaria & ")"

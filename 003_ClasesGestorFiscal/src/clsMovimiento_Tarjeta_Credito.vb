@@ -55,7 +55,7 @@ Public Class clsMovimiento_Tarjeta_Credito
         ' The state is only set by setestado_..._a_LISTO or _a_ANULADO. Without either call, an
         ' empty string is stored.
         query = query & "'" & v_estado_movimiento_tarjeta_credito & "', "
-        query = query & CDbl(v_imp_movimiento_tarjeta_credito) & ") "
+        query = query & CDbl(v_imp_movimiento_tarjeta_credito).ToString(Globalization.CultureInfo.InvariantCulture) & ") "
         
         guardarMovimiento_Tarjeta_Credito = conPostgreSQL.insercion(query)
         conPostgreSQL.closeConection()
@@ -70,7 +70,7 @@ Public Class clsMovimiento_Tarjeta_Credito
         conPostgreSQL.openConection()
         query = "UPDATE movimientos_tarjeta_credito "
         query = query & "SET nro_movimiento_tarjeta_credito = '" & Replace(v_nro_movimiento_tarjeta_credito, "'", "''") & "', "
-        query = query & "imp_movimiento_tarjeta_credito = " & CDbl(v_imp_movimiento_tarjeta_credito) & ", "
+        query = query & "imp_movimiento_tarjeta_credito = " & CDbl(v_imp_movimiento_tarjeta_credito).ToString(Globalization.CultureInfo.InvariantCulture) & ", "
         query = query & "obs_movimiento_tarjeta_credito = '" & Replace(v_obs_movimiento_tarjeta_credito, "'", "''") & "', "
         query = query & "fec_movimiento_tarjeta_credito = '" & v_fec_movimiento_tarjeta_credito & "' "
         query = query & "WHERE (id_movimiento_tarjeta_credito = " & idMovimientoTarjetaCredito & ")"

@@ -36,7 +36,7 @@ Public Class clsOtro_Medio_De_Pago
 		query &= "imp_otro_medio_de_pago) "
 		' Single quotes are doubled so the description stays inside its SQL string literal.
 		query &= "VALUES ('" & Replace(v_des_otro_medio_de_pago, "'", "''") & "', "
-		query &= CDbl(v_imp_otro_medio_de_pago) & ") "
+		query &= CDbl(v_imp_otro_medio_de_pago).ToString(Globalization.CultureInfo.InvariantCulture) & ") "
 
 		guardarOtro_Medio_de_Pago = conPostgreSQL.insercion(query)
 		conPostgreSQL.closeConection()

@@ -112,9 +112,8 @@ Public Class clsTicketDeAccesoAFIP
     query &= "generationtime, "
     query &= "expirationtime "
     query &= "FROM tickets_de_acceso_afip "
-    ' Only the highest id for the service is considered. That row is returned only if its point of
-    ' sale also matches; otherwise the query finds nothing.
-    query &= "WHERE id_ticket_de_acceso_afip = (SELECT MAX(ta.id_ticket_de_acceso_afip) FROM tickets_de_acceso_afip AS ta WHERE ta.servicio = '" & Replace(strServicio, "'", "''") & "')  "
+    ' The highest id stored for this service and point of sale.
+    query &= "WHERE id_ticket_de_acceso_afip = (SELECT MAX(ta.id_ticket_de_acceso_afip) FROM tickets_de_acceso_afip AS ta WHERE ta.servicio = '" & Replace(strServicio, "'", "''") & "' AND ta.nro_punto_venta = " & NroPuntoVenta & ")  "
     query &= "AND nro_punto_venta = " & NroPuntoVenta & " "
 
     conPostgreSQL.consultas(query)

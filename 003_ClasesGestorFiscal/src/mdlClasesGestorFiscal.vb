@@ -16,11 +16,10 @@ Module mdlClasesGestorFiscal
 
 
   Public Function GetNombreBaseConexionDatos() As String
-    Dim cadena As String = "Unknown"
+    Dim cadena As String = "Database=Unknown;"
     cadena = INIRead(GetArchivoConfigINI, "BaseDeDatos", "strConexion2", cadena)
 
-    ' Drops the first 9 characters and the last one, so the stored value must be at least 10
-    ' characters long.
+    ' Drops "Database=" and the closing ";", so the default gives "Unknown".
     cadena = cadena.Substring(9)
     cadena = cadena.Substring(0, cadena.Length - 1)
 

@@ -39,6 +39,22 @@ Public Module BaseDeDatos
     Ejecutar("INSERT INTO operarios VALUES (@p0, 'Operario') ON CONFLICT DO NOTHING", ID_PRUEBA)
     Ejecutar("INSERT INTO tipos_recibos VALUES (@p0, 'Recibo X') ON CONFLICT DO NOTHING", ID_PRUEBA)
     Ejecutar("INSERT INTO monedas VALUES (@p0, 'Pesos') ON CONFLICT DO NOTHING", ID_PRUEBA)
+    Ejecutar("INSERT INTO tipos_comprobantes_retenciones VALUES (@p0, 'Retención IIBB') ON CONFLICT DO NOTHING", ID_PRUEBA)
+    Ejecutar("INSERT INTO tarjetas_credito VALUES (@p0, 'Tarjeta') ON CONFLICT DO NOTHING", ID_PRUEBA)
+  End Sub
+
+  ''' <summary>
+  ''' Runs accion in es-AR, the culture the program sets, where numbers are typed with a decimal
+  ''' comma.
+  ''' </summary>
+  Public Sub EnCulturaDelPrograma(accion As Action)
+    Dim anterior = Threading.Thread.CurrentThread.CurrentCulture
+    Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("es-AR")
+    Try
+      accion()
+    Finally
+      Threading.Thread.CurrentThread.CurrentCulture = anterior
+    End Try
   End Sub
 
   ''' <summary>

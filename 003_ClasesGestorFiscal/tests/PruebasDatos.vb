@@ -14,7 +14,7 @@ Public Class PruebasDatos
   Public Sub FacturaDeVenta_SeGuardaYSeLeeConSusItems()
     Dim id As Long = CrearFactura(1, 123, "activo")
     Try
-      GuardarItem(id, "1", "10.5", "50", "4")
+      EnCulturaDelPrograma(Sub() GuardarItem(id, "1", "10,5", "50", "4"))
       Dim cv As New clsComprobante_Venta
       cv.getComprobante_Venta(id)
       Assert.Equal(id, cv.getid_comprobante_venta())
@@ -94,13 +94,13 @@ Public Class PruebasDatos
              "VALUES (@p0, @p1, @p2, NULL, false, 'recibo de prueba', @p3, @p3, @p3)", idRecibo, New DateTime(2024, 5, 2, 9, 0, 0), ID_PRUEBA, ID_PRUEBA)
     Dim efectivo As New clsEfectivo_Medio_De_Pago
     Dim otro As New clsOtro_Medio_De_Pago
-    Dim idEfectivo As Long, idOtro As Long
+    Dim idEfectivo As Long, idOtro As Long, idRetencion As Long, idTarjeta As Long
     Try
       efectivo.nuevoEfectivo_Medio_de_Pago()
-      efectivo.setimp_efectivo_medio_de_pago("150.5")
+      efectivo.setimp_efectivo_medio_de_pago("150,5")
       efectivo.setimp_equivalente_peso("1")
       efectivo.setfk_id_moneda(ID_PRUEBA)
-      Assert.True(efectivo.guardarEfectivo_Medio_de_Pago())
+      EnCulturaDelPrograma(Sub() Assert.True(efectivo.guardarEfectivo_Medio_de_Pago()))
       idEfectivo = CLng(Ejecutar("SELECT MAX(id_efectivo_medio_de_pago) FROM efectivo_medio_de_pago"))
       Dim enRecibo As New clsEfectivos_Medio_De_Pago_en_Recibos
       Ejecutar("INSERT INTO efectivo_medio_de_pago_en_recibos VALUES (@p0, @p1, 1, @p2)", CLng(enRecibo.MaximoValor()) + 1, idRecibo, idEfectivo)
@@ -134,6 +134,38 @@ Public Class PruebasDatos
       Assert.Equal("Transferencia d'un cliente", otro.getdes_otro_medio_de_pago())
       Assert.Equal(49.5, CDbl(otro.getimp_otro_medio_de_pago()))
 
+      ' Withholding vouchers (kept negative) and card payments, typed with a decimal comma.
+      EnCulturaDelPrograma(
+        Sub()
+          Dim retencion As New clsComprobante_Retencion
+          retencion.nuevoComprobante_Retencion()
+          retencion.setfec_comprobante_retencion("02/05/2024")
+          retencion.setfec_contab_comprobante_retencion("02/05/2024")
+          retencion.setnro_comprobante_retencion("R-1")
+          retencion.setimp_comprobante_retencion("10,25")
+          retencion.setfk_id_tipo_comprobante_retencion(ID_PRUEBA)
+          retencion.setfk_id_cliente(ID_PRUEBA)
+          Assert.True(retencion.guardarComprobante_Retencion())
+          idRetencion = CLng(Ejecutar("SELECT MAX(id_comprobante_retencion) FROM comprobantes_retenciones"))
+          retencion.setimp_comprobante_retencion("20,5")
+          retencion.actualizarComprobante_Retencion(idRetencion)
+          retencion.getComprobante_Retencion(idRetencion)
+          Assert.Equal(-20.5, retencion.getimp_comprobante_retencion())
+
+          Dim tarjeta As New clsMovimiento_Tarjeta_Credito
+          tarjeta.nuevoMovimiento_Tarjeta_Credito()
+          tarjeta.setnro_movimiento_tarjeta_credito("T-1")
+          tarjeta.setfec_movimiento_tarjeta_credito("02/05/2024")
+          tarjeta.setfk_id_tarjeta_credito(ID_PRUEBA)
+          tarjeta.setimp_movimiento_tarjeta_credito("30,75")
+          Assert.True(tarjeta.guardarMovimiento_Tarjeta_Credito())
+          idTarjeta = CLng(Ejecutar("SELECT MAX(id_movimiento_tarjeta_credito) FROM movimientos_tarjeta_credito"))
+          tarjeta.setimp_movimiento_tarjeta_credito("31,25")
+          Assert.True(tarjeta.actualizarMovimiento_Tarjeta_Credito(idTarjeta))
+          tarjeta.getMovimiento_Tarjeta_Credito(idTarjeta)
+          Assert.Equal(31.25, tarjeta.getimp_movimiento_tarjeta_credito())
+        End Sub)
+
       ' A receipt without a number is pending printing until it is numbered.
       Assert.True(r.existeReciboNoImpreso(ID_PRUEBA))
       r.actualizarNumeroRecibo(idRecibo, 77)
@@ -144,6 +176,8 @@ Public Class PruebasDatos
       If idEfectivo > 0 Then Assert.True(efectivo.eliminarEfectivo_Medio_de_Pago(idEfectivo))
       If idOtro > 0 Then Assert.True(otro.eliminarOtro_Medio_de_Pago(idOtro))
       Ejecutar("DELETE FROM recibos WHERE id_recibo = @p0", idRecibo)
+      Ejecutar("DELETE FROM comprobantes_retenciones WHERE id_comprobante_retencion = @p0", idRetencion)
+      Ejecutar("DELETE FROM movimientos_tarjeta_credito WHERE id_movimiento_tarjeta_credito = @p0", idTarjeta)
     End Try
   End Sub
 
@@ -153,12 +187,15 @@ Public Class PruebasDatos
     Ejecutar("INSERT INTO remitos_ventas VALUES (@p0, @p1, @p2, NULL, 'activo', 'remito de prueba', @p2)", idRemito, New DateTime(2024, 6, 1, 8, 0, 0), ID_PRUEBA)
     Dim item As New clsItem_Remito_Venta
     Try
-      For Each cantidad In {"3", "1.5"}
-        item.nuevoItem_Remito_Venta()
-        item.setcan_item_remito_venta(cantidad)
-        item.setfk_id_remito_venta(idRemito)
-        Assert.True(item.guardarItem_Remito_Venta())
-      Next
+      EnCulturaDelPrograma(
+        Sub()
+          For Each cantidad In {"3", "1,5"}
+            item.nuevoItem_Remito_Venta()
+            item.setcan_item_remito_venta(cantidad)
+            item.setfk_id_remito_venta(idRemito)
+            Assert.True(item.guardarItem_Remito_Venta())
+          Next
+        End Sub)
       item.getItem_Remito_Venta(CLng(New clsItems_Remitos_Ventas().MaximoValor()))
       Assert.Equal(1.5, item.getcan_item_remito_venta())
       Assert.Equal(idRemito, item.getfk_id_remito_venta())
@@ -227,10 +264,12 @@ Public Class PruebasDatos
       Assert.Equal(New DateTime(2024, 1, 2, 10, 0, 0), CDate(leido.getexpirationTime()))
       Assert.Equal("1", CStr(leido.getnro_punto_venta()))
 
-      ' The latest ticket of the service belongs to another point of sale: none is found.
+      ' Another point of sale stores a later ticket of the service: each finds its own.
       Guardar(ta, servicio, "2", "token-pv2", "2024-01-04T10:00:00")
-      Assert.False(New clsTicketDeAccesoAFIP().getUltimoTA(1, servicio))
-      Assert.True(New clsTicketDeAccesoAFIP().getUltimoTA(2, servicio))
+      Assert.True(leido.getUltimoTA(1, servicio))
+      Assert.Equal("token'nuevo", leido.gettoken())
+      Assert.True(leido.getUltimoTA(2, servicio))
+      Assert.Equal("token-pv2", leido.gettoken())
 
       ' A ticket the database refuses is reported as not stored.
       ta.nuevoTA()
@@ -262,9 +301,11 @@ Public Class PruebasDatos
       cs.getnombre_cuenta_smtp(), cs.getcontrasena_smtp(), cs.getcuenta_correo(), cs.getrazon_social(), cs.getobs_presupuesto(),
       cs.getEspacioComprobanteVenta_B(), cs.getEspacioComprobanteVenta_A(), cs.getnro_suc_factura(), cs.getnro_suc_remito(),
       cs.getnro_suc_pago(), cs.getnro_suc_recibo(), cs.getdiferencia_valida(), cs.getcant_copias_factura(),
-      cs.getcant_copias_remito(), cs.getcant_copias_pago(), cs.getcant_copias_recibo()}
+      cs.getcant_copias_remito(), cs.getcant_copias_pago(), cs.getcant_copias_recibo(),
+      Ejecutar("SELECT COALESCE(frecuencia_actualizacion_tareas, 0) FROM configuracion_sistema")}
     Try
-      Escribir(cs, {"True", "smtp.ejemplo", "True", "cuenta", "cla've", "a@b.cd", "Empresa S.A.", "Obs", "3", "4", "5", "6", "7", "8", "0.5", "2", "3", "1", "4"})
+      EnCulturaDelPrograma(Sub() Escribir(cs, {"True", "smtp.ejemplo", "True", "cuenta", "cla've", "a@b.cd", "Empresa S.A.", "Obs", "3", "4", "5", "6", "7", "8", "0,5", "2", "3", "1", "4", "15"}))
+      Assert.Equal(15, CInt(Ejecutar("SELECT frecuencia_actualizacion_tareas FROM configuracion_sistema")))
       Dim leida As New clsConfiguracionSistema
       Assert.True(CBool(leida.getimprime_membrete_en_reportes()))
       Assert.True(CBool(leida.getautentificacion_requerida_smtp()))
@@ -293,7 +334,7 @@ Public Class PruebasDatos
     cs.setobs_presupuesto(v(7)) : cs.setespacio_comprobante_venta_b(v(8)) : cs.setespacio_comprobante_venta_a(v(9))
     cs.setnro_suc_factura(v(10)) : cs.setnro_suc_remito(v(11)) : cs.setnro_suc_pago(v(12)) : cs.setnro_suc_recibo(v(13))
     cs.setdiferencia_valida(v(14)) : cs.setcant_copias_factura(v(15)) : cs.setcant_copias_remito(v(16))
-    cs.setcant_copias_pago(v(17)) : cs.setcant_copias_recibo(v(18))
+    cs.setcant_copias_pago(v(17)) : cs.setcant_copias_recibo(v(18)) : cs.setfrecuencia_actualizacion_tareas(v(19))
     cs.actualizarConfiguracion_Sistema()
   End Sub
 End Class
