@@ -196,7 +196,7 @@ Public Class frmPrincipalWSbfe
             verificarConexionInternet_AFIP_BaseDatos()
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            escribirLineaError(ex.Message & Space(1) & Me.Name & Space(1) & "frmPrincipal_Load")
+            escribirLineaError(ex.Message & Space(1) & Me.Name & Space(1) & "btnVerificarConexionInternet_y_AFIP_Click")
         End Try
     End Sub
 
@@ -547,9 +547,9 @@ Public Class frmPrincipalWSbfe
                     ExplicarUso()
                     Return 0
                 Case Else
-                    mensaje = "Error: argumento desconocido: {0}" & args(i)
+                    mensaje = String.Format("Error: argumento desconocido: {0}", args(i))
                     mensaje &= vbLf & vbLf
-                    mensaje &= "Para obtener ayuda: {0} -?" & My.Application.Info.AssemblyName
+                    mensaje &= String.Format("Para obtener ayuda: {0} -?", My.Application.Info.AssemblyName)
                     escribirArchivoTXT(mensaje)
                     Return -2
             End Select
@@ -726,8 +726,9 @@ Public Class frmPrincipalWSbfe
                         lblInfo.Text = lblInfo.Text & DateTime.Now & "Solicitando Autorización." & vbNewLine
 
                         ' The timer restarts here only on a True result. enviarComprobante also
-                        ' re-enables it after storing an error or an A or R result. On its other
-                        ' exits it stays off until btnVerificar is pressed.
+                        ' re-enables it after storing an error (an invalid client CUIT among them)
+                        ' or an A or R result. On its other exits it stays off until btnVerificar
+                        ' is pressed.
                         If enviarComprobante(clsComprobante_Venta.getid_comprobante_venta()) Then
                             reloj.Enabled = True
                         End If
@@ -781,6 +782,7 @@ Public Class frmPrincipalWSbfe
 
                     clsUtilidades.Commint()
                     clsUtilidades.closeConection()
+                    reloj.Enabled = True
                     Exit Function
                 End If
             End If
@@ -1086,10 +1088,13 @@ Public Class frmPrincipalWSbfe
 
                             ' The CAE and the number are written in one transaction. The number
                             ' stored is nroFactura from the last-number query, not a value taken
-                            ' from the response.
+                            ' from the response. Without the CAE the number is not stored either.
                             If Not clsComprobante_Venta_Electronico.actualizarCAE(idComprobanteVenta, cae, caeVencimiento, observacion) Then
                                 MessageBox.Show(Global_MensajeErrorTransaccion, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                 Me.Cursor = Cursors.Default
+                                clsUtilidades.Rollback()
+                                clsUtilidades.closeConection()
+                                Exit Function
                             End If
 
                             If Not clsComprobante_Venta.actualizarNumeroComprobanteVenta(idComprobanteVenta, CLng(numeroComprobante)) Then
@@ -1119,7 +1124,7 @@ Public Class frmPrincipalWSbfe
 
 
             Catch ex As Exception
-                lblInfo.Text = lblInfo.Text & DateTime.Now & "Error: " & objBFEResponseAuthorize.BFEErr.ErrCode & vbNewLine & " - " & objBFEResponseAuthorize.BFEErr.ErrMsg & vbNewLine
+                lblInfo.Text = lblInfo.Text & DateTime.Now & "Error: " & ex.Message & vbNewLine
                 ' Rolls back any transaction opened by the result handling, so a failed update is
                 ' not committed.
                 clsUtilidades.Rollback()

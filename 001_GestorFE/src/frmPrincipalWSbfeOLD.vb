@@ -423,9 +423,9 @@ Public Class frmPrincipalWSbfeOLD
                     Return 0
 
                 Case Else
-                    strMensaje = "Error: argumento desconocido: {0}" & args(i)
+                    strMensaje = String.Format("Error: argumento desconocido: {0}", args(i))
                     strMensaje = strMensaje & vbLf & vbLf
-                    strMensaje = strMensaje & "Para obtener ayuda: {0} -?" & My.Application.Info.AssemblyName
+                    strMensaje = strMensaje & String.Format("Para obtener ayuda: {0} -?", My.Application.Info.AssemblyName)
                     escribirArchivoTXT(strMensaje)
                     Return -2
 
@@ -580,8 +580,9 @@ Public Class frmPrincipalWSbfeOLD
 
                     ' Stopped before the send so that ticks raised while a message box is open
                     ' cannot start a second submission of the same invoice. enviarComprobante
-                    ' restarts the timer itself after recording an error, a CAE or a rejection.
-                    ' Its early exits leave the timer stopped until btnVerificar is clicked.
+                    ' restarts the timer itself after recording an error (an invalid client CUIT
+                    ' among them), a CAE or a rejection. Its other early exits leave the timer
+                    ' stopped until btnVerificar is clicked.
                     reloj.Enabled = False
                     ' Without point-of-sale data the timer is restarted and nothing is sent.
                     If boolConectado = True Then
@@ -631,6 +632,7 @@ Public Class frmPrincipalWSbfeOLD
                     End If
                     clsUtilidades.Commint()
                     clsUtilidades.closeConection()
+                    reloj.Enabled = True
                     Exit Function
                 End If
             End If
@@ -744,8 +746,8 @@ Public Class frmPrincipalWSbfeOLD
                     'El mensaje trae un solo valor bajo la tag Neto, pero cada item-detalle puede tener asociados varios IVA.
                     'Por eso se calcula el porcentaje aca.
                     Dim doubIvaDetalleItem As Double
-                    '=Impuesto*100/neto
-                    doubIvaDetalleItem = myDataSetItem.Tables("TablaMultiple").Rows(i).Item("IVA").ToString * 100 / myDataSetItem.Tables("TablaMultiple").Rows(i).Item("Neto").ToString
+                    '=neto*Impuesto/100
+                    doubIvaDetalleItem = myDataSetItem.Tables("TablaMultiple").Rows(i).Item("Neto").ToString * myDataSetItem.Tables("TablaMultiple").Rows(i).Item("IVA").ToString / 100
                     .Imp_total = CDbl(myDataSetItem.Tables("TablaMultiple").Rows(i).Item("Neto").ToString) + doubIvaDetalleItem
                     .Iva_id = myDataSetItem.Tables("TablaMultiple").Rows(i).Item("CodIva").ToString
                 End With
@@ -775,9 +777,9 @@ Public Class frmPrincipalWSbfeOLD
                 'Opcional, sólo hasta último número del secuencial para el Tipo de Comprobante y Punto de Venta
                 'Este va al principio ya que se usa para autorizar.
                 .Cbte_nro = objComprobanteAAutorizarCbteNro
-                .Imp_total = 11.1
+                .Imp_total = clsItems_Comprobantes_Ventas.getImporteTotalComprobante(idComprobanteVenta)
                 .Imp_tot_conc = 0
-                .Imp_neto = 100
+                .Imp_neto = clsItems_Comprobantes_Ventas.getImporteNetoComprobante(idComprobanteVenta)
                 .Impto_liq = 0
                 .Impto_liq_rni = 0
                 .Imp_op_ex = 0
@@ -841,7 +843,8 @@ Public Class frmPrincipalWSbfeOLD
                     End If
                 End If
             Catch ex As Exception
-
+                lblInfo.Text = lblInfo.Text & DateTime.Now & "Error: " & ex.Message & vbNewLine
+                Exit Function
             End Try
 
             Dim loginTicketRequest As String
@@ -861,13 +864,13 @@ Public Class frmPrincipalWSbfeOLD
                 xmlNodeReclist = XmlDoc.SelectSingleNode("BFEResponseAuthorize")
                 xmlNode = xmlNodeReclist.LastChild
 
-                MsgBox(xmlNodeReclist.ChildNodes.Item(0).FirstChild.InnerText)
-                MsgBox(xmlNodeReclist.ChildNodes.Item(0).ChildNodes.Item(0).InnerText)
-                MsgBox(xmlNodeReclist.ChildNodes.Item(0).ChildNodes.Item(1).InnerText)
-                MsgBox(xmlNodeReclist.ChildNodes.Item(0).ChildNodes.Item(0).InnerText)
-                MsgBox(xmlNodeReclist.ChildNodes.Item(0).ChildNodes.Item(1).InnerText)
-                MsgBox(xmlNodeReclist.ChildNodes.Item(0).ChildNodes.Item(0).InnerText)
-                MsgBox(xmlNodeReclist.ChildNodes.Item(0).ChildNodes.Item(1).InnerText)
+                Debug.WriteLine(xmlNodeReclist.ChildNodes.Item(0).FirstChild.InnerText)
+                Debug.WriteLine(xmlNodeReclist.ChildNodes.Item(0).ChildNodes.Item(0).InnerText)
+                Debug.WriteLine(xmlNodeReclist.ChildNodes.Item(0).ChildNodes.Item(1).InnerText)
+                Debug.WriteLine(xmlNodeReclist.ChildNodes.Item(0).ChildNodes.Item(0).InnerText)
+                Debug.WriteLine(xmlNodeReclist.ChildNodes.Item(0).ChildNodes.Item(1).InnerText)
+                Debug.WriteLine(xmlNodeReclist.ChildNodes.Item(0).ChildNodes.Item(0).InnerText)
+                Debug.WriteLine(xmlNodeReclist.ChildNodes.Item(0).ChildNodes.Item(1).InnerText)
 
                 Dim FECAEResponse As Xml.XmlNode
                 FECAEResponse = xmlNode.LastChild
@@ -877,11 +880,11 @@ Public Class frmPrincipalWSbfeOLD
                 lblInfo.Text = lblInfo.Text & DateTime.Now & "ID: " & strNroDocumento & vbNewLine
                 lblInfo.Text = lblInfo.Text & DateTime.Now & "RESULTADO: " & xmlNodeReclist.ChildNodes.Item(0).ChildNodes.Item(5).InnerText & ".  (A=APROBADO, R=RECHAZADO)" & vbNewLine
                 Dim strCAE, strVencCAE, strObservacion As String
-                ' Exactly ten children under the root means the observation (index 7) and the CAE
-                ' hour (index 4) are also read. Any other count leaves the observation empty and
-                ' reads only the CAE and its due date.
-                If Not xmlNodeReclist.ChildNodes.Count <> 10 Then
-                    strObservacion = xmlNodeReclist.ChildNodes.Item(0).ChildNodes.Item(7).InnerText
+                ' When the result carries an observation, it and the CAE hour (index 4) are also
+                ' read. Without one the observation is left empty and only the CAE and its due
+                ' date are read.
+                If Not xmlNodeReclist.ChildNodes.Item(0).Item("Obs") Is Nothing Then
+                    strObservacion = xmlNodeReclist.ChildNodes.Item(0).Item("Obs").InnerText
                     lblInfo.Text = lblInfo.Text & DateTime.Now & "OBS: " & strObservacion & vbNewLine
                     strCAE = xmlNodeReclist.ChildNodes.Item(0).ChildNodes.Item(2).InnerText
                     lblInfo.Text = lblInfo.Text & DateTime.Now & "CAE: " & strCAE & vbNewLine
@@ -908,6 +911,9 @@ Public Class frmPrincipalWSbfeOLD
                         If clsComprobante_Venta_Electronico.actualizarCAE(idComprobanteVenta, strCAE, strVencCAE, strObservacion) = False Then
                             MessageBox.Show(Global_MensajeErrorTransaccion, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                             Cursor = Cursors.Default
+                            clsUtilidades.Rollback()
+                            clsUtilidades.closeConection()
+                            Exit Function
                         End If
 
                         ' The invoice takes the number that was requested from the service,

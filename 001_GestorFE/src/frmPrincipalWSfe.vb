@@ -512,11 +512,9 @@ Public Class frmPrincipalWSfe
                 ExplicarUso()
                 Return 0
             Else
-                ' The strings are concatenated, not passed to String.Format, so the literal {0}
-                ' stays in the logged text, followed by the argument.
-                strMsgError = "Error: argumento desconocido: {0}" + args_i
+                strMsgError = String.Format("Error: argumento desconocido: {0}", args_i)
                 strMsgError = strMsgError + Constants.vbLf
-                strMsgError = strMsgError + vbLf + "Para obtener ayuda: {0} -?" + My.Application.Info.AssemblyName
+                strMsgError = strMsgError + vbLf + String.Format("Para obtener ayuda: {0} -?", My.Application.Info.AssemblyName)
                 escribirArchivoTXT(strMsgError)
                 Return -2
             End If
@@ -707,8 +705,8 @@ Public Class frmPrincipalWSfe
                     If boolConectado Then
                         lblInfo.Text = lblInfo.Text + CStr(DateTime.Now) + "Solicitando Autorización." + vbNewLine
                         ' enviarComprobante never returns True; it re-enables reloj itself on the
-                        ' error, approved and rejected paths. Its other exits (invalid client
-                        ' CUIT, failed last-number query, response without header, unexpected
+                        ' invalid client CUIT, error, approved and rejected paths. Its other exits
+                        ' (failed last-number query, response without header, unexpected
                         ' exceptions) leave polling stopped until a button restarts it.
                         resultadoEnvio = enviarComprobante(clsComprobante_Venta.getid_comprobante_venta())
                         If resultadoEnvio = True Then
@@ -770,6 +768,7 @@ Public Class frmPrincipalWSfe
                     Rem FinTransaccion
                     clsUtilidades.Commint()
                     clsUtilidades.closeConection()
+                    reloj.Enabled = True
                     GoTo salir
                 End If
             Else
@@ -1113,10 +1112,10 @@ Public Class frmPrincipalWSfe
                         lblInfo.Text = lblInfo.Text + resultadoAFIP
                         escribirArchivoRegistroActividadesTXT(resultadoAFIP)
 
-                        ' "A" writes the CAE and the number in one transaction. "R" stores the
-                        ' observations as the error. Commint runs even when an update reports
-                        ' failure. Any other result matches neither case, so nothing is stored and
-                        ' polling stays stopped.
+                        ' "A" writes the CAE and the number in one transaction; without the CAE the
+                        ' number is not stored and polling stays stopped. "R" stores the
+                        ' observations as the error. Any other result matches neither case, so
+                        ' nothing is stored and polling stays stopped.
                         Select Case objFECAEResponse.FeCabResp.Resultado
                             Case "A"
                                 Rem InicioTransaccion
@@ -1126,6 +1125,9 @@ Public Class frmPrincipalWSfe
                                 If clsComprobante_Venta_Electronico.actualizarCAE(idComprobanteVenta, caeAux, vencimientoCAEAux, observacionesCAE) = False Then
                                     MessageBox.Show(Global_MensajeErrorTransaccion, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     Me.Cursor = Cursors.Default
+                                    clsUtilidades.Rollback()
+                                    clsUtilidades.closeConection()
+                                    GoTo salir
                                 Else
                                     escribirArchivoRegistroActividadesTXT(CStr(DateTime.Now) + "Actualizado en Base: CAE." + vbNewLine)
                                 End If
@@ -1167,7 +1169,7 @@ Public Class frmPrincipalWSfe
             Catch excepcionEventos As Exception
                 ' Rolls back and closes any transaction opened above, for example when an update
                 ' throws between Begin and Commint.
-                lblInfo.Text = lblInfo.Text + CStr(DateTime.Now) + "Error Evento: " + objFECAEResponse.Events(i).Code.ToString + vbNewLine + "objFECAEResponse.Events(i).Msg: " + objFECAEResponse.Events(i).Msg + vbNewLine
+                lblInfo.Text = lblInfo.Text + CStr(DateTime.Now) + "Error Evento: " + excepcionEventos.Message + vbNewLine
 
                 clsUtilidades.Rollback()
 

@@ -55,10 +55,13 @@ Public Class PruebasGestorFE
   Public Sub UnaFacturaPendienteRecibeCAEYSeEncuentra()
     Assert.Equal(0, PedirTicket(formulario, "wsfe"))
     BaseDeDatos.CrearTablasBasicas()
-    Dim id As Long = BaseDeDatos.CrearFactura(1, Nothing, "activo")
+    Dim erroneo As Long = BaseDeDatos.CrearFactura(1, Nothing, "activo")
+    Dim id As Long
     Try
-      ' The steps Show and the first reloj tick take, without pumping a message loop.
+      ' The steps Show and the reloj ticks take, without pumping a message loop.
       Ejecutar(formulario, "frmPrincipal_Load")
+      ElCUITErroneoQuedaRegistradoYSigueBuscando(formulario, erroneo)
+      id = BaseDeDatos.CrearFactura(1, Nothing, "activo")
       Ejecutar(formulario, "reloj_Tick")
       Dim comprobante As New clsComprobante_Venta
       comprobante.getComprobante_Venta(id)
@@ -70,7 +73,8 @@ Public Class PruebasGestorFE
       consulta.CbteNro = 2
       Assert.Equal(602, CType(Privado(formulario, "objWSFEV1"), wsfev1.Service).FECompConsultar(Privado(formulario, "FEAuthRequest"), consulta).Errors(0).Code)
     Finally
-      BaseDeDatos.BorrarFactura(id)
+      BaseDeDatos.BorrarFactura(erroneo)
+      If id > 0 Then BaseDeDatos.BorrarFactura(id)
     End Try
   End Sub
 
@@ -81,17 +85,25 @@ Public Class PruebasGestorFE
     Assert.False(esCUITValido("2012345678"))
   End Sub
 
+  ''' <summary>
+  ''' A pending bonds invoice: WSBFE items carry the product's NCM code, unit of measure and IVA
+  ''' code.
+  ''' </summary>
+  Private Shared Function CrearFacturaDeBonos() As Long
+    BaseDeDatos.CrearTablasBasicas()
+    BaseDeDatos.Ejecutar("INSERT INTO productos_unidades_de_medidas VALUES (@p0, '7') ON CONFLICT DO NOTHING", BaseDeDatos.ID_PRUEBA)
+    BaseDeDatos.Ejecutar("INSERT INTO productos (id_producto, cod_producto, des_producto, nomenclatura_ncm, fk_id_producto_unidad_de_medida) VALUES (@p0, 'T1', 'Torno', '84581100', @p0) ON CONFLICT DO NOTHING", BaseDeDatos.ID_PRUEBA)
+    BaseDeDatos.Ejecutar("INSERT INTO alicuotas_iva SELECT 5, 21 WHERE NOT EXISTS (SELECT 1 FROM alicuotas_iva WHERE imp_alicuota_iva = 21)")
+    Dim id As Long = BaseDeDatos.CrearFactura(1, Nothing, "activo")
+    BaseDeDatos.Ejecutar("INSERT INTO productos_x_items_comprobantes_ventas SELECT id_item_comprobante_venta, @p0 FROM items_comprobantes_ventas WHERE fk_id_comprobante_venta = @p1", BaseDeDatos.ID_PRUEBA, id)
+    Return id
+  End Function
+
   <Fact>
   Public Sub UnaFacturaDeBonosPendienteRecibeCAEYSeEncuentra()
     Using formulario As New frmPrincipalWSbfe
       Assert.Equal(0, PedirTicket(formulario, "wsbfe"))
-      BaseDeDatos.CrearTablasBasicas()
-      ' WSBFE items carry the product's NCM code, unit of measure and IVA code.
-      BaseDeDatos.Ejecutar("INSERT INTO productos_unidades_de_medidas VALUES (@p0, '7') ON CONFLICT DO NOTHING", BaseDeDatos.ID_PRUEBA)
-      BaseDeDatos.Ejecutar("INSERT INTO productos (id_producto, cod_producto, des_producto, nomenclatura_ncm, fk_id_producto_unidad_de_medida) VALUES (@p0, 'T1', 'Torno', '84581100', @p0) ON CONFLICT DO NOTHING", BaseDeDatos.ID_PRUEBA)
-      BaseDeDatos.Ejecutar("INSERT INTO alicuotas_iva SELECT 5, 21 WHERE NOT EXISTS (SELECT 1 FROM alicuotas_iva WHERE imp_alicuota_iva = 21)")
-      Dim id As Long = BaseDeDatos.CrearFactura(1, Nothing, "activo")
-      BaseDeDatos.Ejecutar("INSERT INTO productos_x_items_comprobantes_ventas SELECT id_item_comprobante_venta, @p0 FROM items_comprobantes_ventas WHERE fk_id_comprobante_venta = @p1", BaseDeDatos.ID_PRUEBA, id)
+      Dim id As Long = CrearFacturaDeBonos()
       Try
         Ejecutar(formulario, "frmPrincipal_Load")
         Ejecutar(formulario, "reloj_Tick")
@@ -124,6 +136,47 @@ Public Class PruebasGestorFE
       Assert.Equal(antes + 1, CLng(BaseDeDatos.Ejecutar(CUANTOS)))
       Assert.True(CType(Privado(formulario, "_reloj"), Windows.Forms.Timer).Enabled)
     End Using
+  End Sub
+
+  <Fact>
+  Public Sub ElFormularioAnteriorRegistraUnCUITErroneoYSigueConLaFacturaSiguiente()
+    Using formulario As New frmPrincipalWSbfeOLD
+      Assert.Equal(0, PedirTicket(formulario, "wsbfe"))
+      ' Without a network its ping to www.google.com fails; the connection check is taken as passed.
+      formulario.GetType().GetField("boolConectado", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(formulario, True)
+      Dim reloj = CType(Privado(formulario, "_reloj"), Windows.Forms.Timer)
+      Dim ids As New List(Of Long) From {CrearFacturaDeBonos()}
+      Try
+        ElCUITErroneoQuedaRegistradoYSigueBuscando(formulario, ids(0))
+
+        ' The next invoice is sent with its own amounts: 2 x 100 plus 21% IVA.
+        ids.Add(CrearFacturaDeBonos())
+        Ejecutar(formulario, "reloj_Tick")
+        Dim comprobante As New clsComprobante_Venta
+        comprobante.getComprobante_Venta(ids(1))
+        Assert.Equal(1L, CLng(comprobante.getnro_comprobante_venta()))
+        Dim consulta As New Wsbfe.ClsBFEGetCMP With {.Punto_vta = 1, .Tipo_cbte = 1, .Cbte_nro = 1}
+        Dim guardado = CType(Privado(formulario, "objWSBFE"), Wsbfe.Service).BFEGetCMP(Privado(formulario, "objClsBFEAuthRequest"), consulta).BFEResultGet
+        Assert.Equal(242.0, guardado.Imp_total, 6)
+        Assert.Equal(200.0, guardado.Imp_neto, 6)
+        Assert.True(reloj.Enabled)
+      Finally
+        BaseDeDatos.Ejecutar("DELETE FROM productos_x_items_comprobantes_ventas WHERE fk_id_producto = @p0", BaseDeDatos.ID_PRUEBA)
+        ids.ForEach(AddressOf BaseDeDatos.BorrarFactura)
+      End Try
+    End Using
+  End Sub
+
+  ''' <summary>
+  ''' Gives the pending invoice a client whose CUIT has a wrong check digit and runs a tick: the
+  ''' error is stored on the invoice and the form goes on polling.
+  ''' </summary>
+  Private Shared Sub ElCUITErroneoQuedaRegistradoYSigueBuscando(formulario As Object, id As Long)
+    BaseDeDatos.Ejecutar("INSERT INTO clientes (id_cliente, raz_soc_cliente, doc_cliente, fk_id_tipo_documento, fk_id_tipo_iva) VALUES (@p0, 'CUIT erróneo', '20123456785', @p1, @p1) ON CONFLICT DO NOTHING", BaseDeDatos.ID_PRUEBA + 1, BaseDeDatos.ID_PRUEBA)
+    BaseDeDatos.Ejecutar("UPDATE comprobantes_ventas SET fk_id_cliente = @p0 WHERE id_comprobante_venta = @p1", BaseDeDatos.ID_PRUEBA + 1, id)
+    Ejecutar(formulario, "reloj_Tick")
+    Assert.Equal("Error en el CUIT del Cliente (Vacio)", BaseDeDatos.Ejecutar("SELECT error FROM comprobantes_ventas_electronicos WHERE fk_id_comprobante_venta = @p0", id))
+    Assert.True(CType(Privado(formulario, "_reloj"), Windows.Forms.Timer).Enabled)
   End Sub
 
   <Fact>
