@@ -145,7 +145,7 @@ Namespace Wsbfe
 
     ''' <summary>
     ''' Field order matters: frmPrincipalWSbfeOLD reads the saved response by child position (0 Id,
-    ''' 1 Cuit, 2 Cae, 3 Fch_venc_Cae, 4 Fch_cbte, 5 Resultado, 7 Obs).
+    ''' 1 Cuit, 2 Cae, 3 Fch_venc_Cae, 4 Fch_cbte, 5 Resultado), and Obs by name.
     ''' </summary>
     Public Class ClsBFEResultAuth
         Public Id As Long
