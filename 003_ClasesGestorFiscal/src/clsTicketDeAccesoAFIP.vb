@@ -114,7 +114,6 @@ Public Class clsTicketDeAccesoAFIP
     query &= "FROM tickets_de_acceso_afip "
     ' The highest id stored for this service and point of sale.
     query &= "WHERE id_ticket_de_acceso_afip = (SELECT MAX(ta.id_ticket_de_acceso_afip) FROM tickets_de_acceso_afip AS ta WHERE ta.servicio = '" & Replace(strServicio, "'", "''") & "' AND ta.nro_punto_venta = " & NroPuntoVenta & ")  "
-    query &= "AND nro_punto_venta = " & NroPuntoVenta & " "
 
     conPostgreSQL.consultas(query)
 
