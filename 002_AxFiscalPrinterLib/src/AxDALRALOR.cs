@@ -855,18 +855,11 @@ namespace AxFiscalPrinterLib {
             paramsArray[0] = iDCampo;
             paramsArray[1] = texto;
             paramsArray[2] = System.Reflection.Missing.Value;
-            // temp0 and paramsArray0 are further names for the same array, not copies. Invoke sees
-            // exactly what was written into paramsArray.
-            object[] temp0 = paramsArray;
-            object[] paramsArray0 = temp0;
-            // Despite its name, this holds the IFiscal interface type, and the method is looked up
-            // on it by name.
-            Type paramTypesArray = typeof(FiscalPrinterLib.IFiscal);
-            MethodInfo invokeMethodInfo = paramTypesArray.GetMethod("ImprimirInfoEnDNFH");
+            MethodInfo invokeMethodInfo = typeof(FiscalPrinterLib.IFiscal).GetMethod("ImprimirInfoEnDNFH");
             // Invoke wraps any exception thrown by the COM call in TargetInvocationException,
             // unlike the direct call in the next overload. Callers catching COMException must look
             // at InnerException for calls made through this form.
-            invokeMethodInfo.Invoke(this.ocx, paramsArray0);
+            invokeMethodInfo.Invoke(this.ocx, paramsArray);
         }
 
         /// <summary>
@@ -905,18 +898,14 @@ namespace AxFiscalPrinterLib {
         }
         
         /// <summary>
-        /// Returns the control's own answer. The local starts at false but is overwritten by the
-        /// call before it is returned, so this method never returns false without asking the
-        /// control.
+        /// Returns the control's own answer.
         /// </summary>
         public virtual bool VerificarModelo() {
             if ((this.ocx == null))
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("VerificarModelo", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool VerificarModeloRet = default(bool);
-            VerificarModeloRet = this.ocx.VerificarModelo();
-            return VerificarModeloRet;
+            return this.ocx.VerificarModelo();
         }
         
         /// <summary>
@@ -959,11 +948,8 @@ namespace AxFiscalPrinterLib {
             paramsArray[14] = System.Reflection.Missing.Value;
             paramsArray[15] = System.Reflection.Missing.Value;
             paramsArray[16] = System.Reflection.Missing.Value;
-            object[] temp0 = paramsArray;
-            object[] paramsArray0 = temp0;
-            Type paramTypesArray = typeof(FiscalPrinterLib.IFiscal);
-            MethodInfo invokeMethodInfo = paramTypesArray.GetMethod("ObtenerConfiguracion");
-            invokeMethodInfo.Invoke(this.ocx, paramsArray0);
+            MethodInfo invokeMethodInfo = typeof(FiscalPrinterLib.IFiscal).GetMethod("ObtenerConfiguracion");
+            invokeMethodInfo.Invoke(this.ocx, paramsArray);
         }
 
         /// <summary>
@@ -988,9 +974,7 @@ namespace AxFiscalPrinterLib {
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("LeerIVA", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool LeerIVARet = default(bool);
-            LeerIVARet = this.ocx.LeerIVA(documento, out alicuota, out montoIVA, out impuestosInternos, out iVANoInscripto, out baseImponible);
-            return LeerIVARet;
+            return this.ocx.LeerIVA(documento, out alicuota, out montoIVA, out impuestosInternos, out iVANoInscripto, out baseImponible);
         }
         
         /// <summary>
@@ -1002,9 +986,7 @@ namespace AxFiscalPrinterLib {
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("LeerPercepcionesPorIVA", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool LeerPercepcionesPorIVARet = default(bool);
-            LeerPercepcionesPorIVARet = this.ocx.LeerPercepcionesPorIVA(documento, out alicuota, out montoPercepcion);
-            return LeerPercepcionesPorIVARet;
+            return this.ocx.LeerPercepcionesPorIVA(documento, out alicuota, out montoPercepcion);
         }
         
         /// <summary>
@@ -1015,9 +997,7 @@ namespace AxFiscalPrinterLib {
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("LeerPercepcionesGenerales", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool LeerPercepcionesGeneralesRet = default(bool);
-            LeerPercepcionesGeneralesRet = this.ocx.LeerPercepcionesGenerales(documento, out montoPercepcion);
-            return LeerPercepcionesGeneralesRet;
+            return this.ocx.LeerPercepcionesGenerales(documento, out montoPercepcion);
         }
         
         /// <summary>
@@ -1046,11 +1026,8 @@ namespace AxFiscalPrinterLib {
             paramsArray[1] = System.Reflection.Missing.Value;
             paramsArray[2] = System.Reflection.Missing.Value;
             paramsArray[3] = System.Reflection.Missing.Value;
-            object[] temp0 = paramsArray;
-            object[] paramsArray0 = temp0;
-            Type paramTypesArray = typeof(FiscalPrinterLib.IFiscal);
-            MethodInfo invokeMethodInfo = paramTypesArray.GetMethod("ObtenerCAIUltimoDocumentoA");
-            invokeMethodInfo.Invoke(this.ocx, paramsArray0);
+            MethodInfo invokeMethodInfo = typeof(FiscalPrinterLib.IFiscal).GetMethod("ObtenerCAIUltimoDocumentoA");
+            invokeMethodInfo.Invoke(this.ocx, paramsArray);
         }
 
         /// <summary>
@@ -1079,11 +1056,8 @@ namespace AxFiscalPrinterLib {
             paramsArray[0] = capacidad;
             paramsArray[1] = System.Reflection.Missing.Value;
             paramsArray[2] = System.Reflection.Missing.Value;
-            object[] temp0 = paramsArray;
-            object[] paramsArray0 = temp0;
-            Type paramTypesArray = typeof(FiscalPrinterLib.IFiscal);
-            MethodInfo invokeMethodInfo = paramTypesArray.GetMethod("Capacidades");
-            return ((bool)(invokeMethodInfo.Invoke(this.ocx, paramsArray0)));
+            MethodInfo invokeMethodInfo = typeof(FiscalPrinterLib.IFiscal).GetMethod("Capacidades");
+            return ((bool)(invokeMethodInfo.Invoke(this.ocx, paramsArray)));
         }
 
         /// <summary>
@@ -1095,9 +1069,7 @@ namespace AxFiscalPrinterLib {
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("Capacidades", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool CapacidadesRet = default(bool);
-            CapacidadesRet = this.ocx.Capacidades(capacidad, subCapacidad, out resultado);
-            return CapacidadesRet;
+            return this.ocx.Capacidades(capacidad, subCapacidad, out resultado);
         }
         
         /// <summary>
@@ -1110,9 +1082,7 @@ namespace AxFiscalPrinterLib {
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("get_NombreDeFantasia", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string get_NombreDeFantasiaRet = default(string);
-            get_NombreDeFantasiaRet = this.ocx.get_NombreDeFantasia(linea);
-            return get_NombreDeFantasiaRet;
+            return this.ocx.get_NombreDeFantasia(linea);
         }
         
         /// <summary>
@@ -1135,9 +1105,7 @@ namespace AxFiscalPrinterLib {
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("LeerPercepcionesPorDescripcion", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool LeerPercepcionesPorDescripcionRet = default(bool);
-            LeerPercepcionesPorDescripcionRet = this.ocx.LeerPercepcionesPorDescripcion(documento, out descripcion, out montoPercepcion);
-            return LeerPercepcionesPorDescripcionRet;
+            return this.ocx.LeerPercepcionesPorDescripcion(documento, out descripcion, out montoPercepcion);
         }
         
         /// <summary>
@@ -1155,11 +1123,8 @@ namespace AxFiscalPrinterLib {
             paramsArray[1] = monto;
             paramsArray[2] = System.Reflection.Missing.Value;
             paramsArray[3] = System.Reflection.Missing.Value;
-            object[] temp0 = paramsArray;
-            object[] paramsArray0 = temp0;
-            Type paramTypesArray = typeof(FiscalPrinterLib.IFiscal);
-            MethodInfo invokeMethodInfo = paramTypesArray.GetMethod("DevolverPago");
-            invokeMethodInfo.Invoke(this.ocx, paramsArray0);
+            MethodInfo invokeMethodInfo = typeof(FiscalPrinterLib.IFiscal).GetMethod("DevolverPago");
+            invokeMethodInfo.Invoke(this.ocx, paramsArray);
         }
 
         /// <summary>
@@ -1220,11 +1185,8 @@ namespace AxFiscalPrinterLib {
             object[] paramsArray = new object[2];
             paramsArray[0] = System.Reflection.Missing.Value;
             paramsArray[1] = System.Reflection.Missing.Value;
-            object[] temp0 = paramsArray;
-            object[] paramsArray0 = temp0;
-            Type paramTypesArray = typeof(FiscalPrinterLib.IFiscal);
-            MethodInfo invokeMethodInfo = paramTypesArray.GetMethod("EstadoInternoImpresor");
-            invokeMethodInfo.Invoke(this.ocx, paramsArray0);
+            MethodInfo invokeMethodInfo = typeof(FiscalPrinterLib.IFiscal).GetMethod("EstadoInternoImpresor");
+            invokeMethodInfo.Invoke(this.ocx, paramsArray);
         }
 
         /// <summary>
@@ -1278,11 +1240,8 @@ namespace AxFiscalPrinterLib {
             paramsArray[15] = System.Reflection.Missing.Value;
             paramsArray[16] = System.Reflection.Missing.Value;
             paramsArray[17] = System.Reflection.Missing.Value;
-            object[] temp0 = paramsArray;
-            object[] paramsArray0 = temp0;
-            Type paramTypesArray = typeof(FiscalPrinterLib.IFiscal);
-            MethodInfo invokeMethodInfo = paramTypesArray.GetMethod("ReporteZIndividualPorNumero");
-            invokeMethodInfo.Invoke(this.ocx, paramsArray0);
+            MethodInfo invokeMethodInfo = typeof(FiscalPrinterLib.IFiscal).GetMethod("ReporteZIndividualPorNumero");
+            invokeMethodInfo.Invoke(this.ocx, paramsArray);
         }
 
         /// <summary>
@@ -1324,11 +1283,8 @@ namespace AxFiscalPrinterLib {
             paramsArray[15] = System.Reflection.Missing.Value;
             paramsArray[16] = System.Reflection.Missing.Value;
             paramsArray[17] = System.Reflection.Missing.Value;
-            object[] temp0 = paramsArray;
-            object[] paramsArray0 = temp0;
-            Type paramTypesArray = typeof(FiscalPrinterLib.IFiscal);
-            MethodInfo invokeMethodInfo = paramTypesArray.GetMethod("ReporteZIndividualPorFecha");
-            invokeMethodInfo.Invoke(this.ocx, paramsArray0);
+            MethodInfo invokeMethodInfo = typeof(FiscalPrinterLib.IFiscal).GetMethod("ReporteZIndividualPorFecha");
+            invokeMethodInfo.Invoke(this.ocx, paramsArray);
         }
 
         /// <summary>
@@ -1398,11 +1354,8 @@ namespace AxFiscalPrinterLib {
             paramsArray[20] = System.Reflection.Missing.Value;
             paramsArray[21] = System.Reflection.Missing.Value;
             paramsArray[22] = System.Reflection.Missing.Value;
-            object[] temp0 = paramsArray;
-            object[] paramsArray0 = temp0;
-            Type paramTypesArray = typeof(FiscalPrinterLib.IFiscal);
-            MethodInfo invokeMethodInfo = paramTypesArray.GetMethod("LeerMemoriaDeTrabajo");
-            invokeMethodInfo.Invoke(this.ocx, paramsArray0);
+            MethodInfo invokeMethodInfo = typeof(FiscalPrinterLib.IFiscal).GetMethod("LeerMemoriaDeTrabajo");
+            invokeMethodInfo.Invoke(this.ocx, paramsArray);
         }
 
         /// <summary>
@@ -1456,11 +1409,8 @@ namespace AxFiscalPrinterLib {
             paramsArray[14] = System.Reflection.Missing.Value;
             paramsArray[15] = System.Reflection.Missing.Value;
             paramsArray[16] = System.Reflection.Missing.Value;
-            object[] temp0 = paramsArray;
-            object[] paramsArray0 = temp0;
-            Type paramTypesArray = typeof(FiscalPrinterLib.IFiscal);
-            MethodInfo invokeMethodInfo = paramTypesArray.GetMethod("ConfigurarControladorCompleto");
-            invokeMethodInfo.Invoke(this.ocx, paramsArray0);
+            MethodInfo invokeMethodInfo = typeof(FiscalPrinterLib.IFiscal).GetMethod("ConfigurarControladorCompleto");
+            invokeMethodInfo.Invoke(this.ocx, paramsArray);
         }
 
         /// <summary>
@@ -1530,9 +1480,7 @@ namespace AxFiscalPrinterLib {
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("get_Encabezado", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string get_EncabezadoRet = default(string);
-            get_EncabezadoRet = this.ocx.get_Encabezado(linea);
-            return get_EncabezadoRet;
+            return this.ocx.get_Encabezado(linea);
         }
         
         /// <summary>
@@ -1574,11 +1522,8 @@ namespace AxFiscalPrinterLib {
             paramsArray[4] = System.Reflection.Missing.Value;
             paramsArray[5] = System.Reflection.Missing.Value;
             paramsArray[6] = System.Reflection.Missing.Value;
-            object[] temp0 = paramsArray;
-            object[] paramsArray0 = temp0;
-            Type paramTypesArray = typeof(FiscalPrinterLib.IFiscal);
-            MethodInfo invokeMethodInfo = paramTypesArray.GetMethod("Subtotal");
-            invokeMethodInfo.Invoke(this.ocx, paramsArray0);
+            MethodInfo invokeMethodInfo = typeof(FiscalPrinterLib.IFiscal).GetMethod("Subtotal");
+            invokeMethodInfo.Invoke(this.ocx, paramsArray);
         }
 
         /// <summary>
@@ -1638,11 +1583,8 @@ namespace AxFiscalPrinterLib {
             }
             object[] paramsArray = new object[1];
             paramsArray[0] = System.Reflection.Missing.Value;
-            object[] temp0 = paramsArray;
-            object[] paramsArray0 = temp0;
-            Type paramTypesArray = typeof(FiscalPrinterLib.IFiscal);
-            MethodInfo invokeMethodInfo = paramTypesArray.GetMethod("BajaFiscal");
-            invokeMethodInfo.Invoke(this.ocx, paramsArray0);
+            MethodInfo invokeMethodInfo = typeof(FiscalPrinterLib.IFiscal).GetMethod("BajaFiscal");
+            invokeMethodInfo.Invoke(this.ocx, paramsArray);
         }
 
         /// <summary>
@@ -1693,17 +1635,14 @@ namespace AxFiscalPrinterLib {
         }
         
         /// <summary>
-        /// Returns the string the control provides. The local default of null is replaced by the
-        /// call's result before return.
+        /// Returns the string the control provides.
         /// </summary>
         public virtual string ObtenerVersionDelControlador() {
             if ((this.ocx == null))
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ObtenerVersionDelControlador", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string ObtenerVersionDelControladorRet = default(string);
-            ObtenerVersionDelControladorRet = this.ocx.ObtenerVersionDelControlador();
-            return ObtenerVersionDelControladorRet;
+            return this.ocx.ObtenerVersionDelControlador();
         }
         
         /// <summary>
@@ -1728,11 +1667,8 @@ namespace AxFiscalPrinterLib {
             object[] paramsArray = new object[2];
             paramsArray[0] = tipo;
             paramsArray[1] = System.Reflection.Missing.Value;
-            object[] temp0 = paramsArray;
-            object[] paramsArray0 = temp0;
-            Type paramTypesArray = typeof(FiscalPrinterLib.IFiscal);
-            MethodInfo invokeMethodInfo = paramTypesArray.GetMethod("AbrirDNFH");
-            invokeMethodInfo.Invoke(this.ocx, paramsArray0);
+            MethodInfo invokeMethodInfo = typeof(FiscalPrinterLib.IFiscal).GetMethod("AbrirDNFH");
+            invokeMethodInfo.Invoke(this.ocx, paramsArray);
         }
 
         /// <summary>
@@ -1792,11 +1728,8 @@ namespace AxFiscalPrinterLib {
             object[] paramsArray = new object[2];
             paramsArray[0] = System.Reflection.Missing.Value;
             paramsArray[1] = System.Reflection.Missing.Value;
-            object[] temp0 = paramsArray;
-            object[] paramsArray0 = temp0;
-            Type paramTypesArray = typeof(FiscalPrinterLib.IFiscal);
-            MethodInfo invokeMethodInfo = paramTypesArray.GetMethod("CerrarDNFH");
-            invokeMethodInfo.Invoke(this.ocx, paramsArray0);
+            MethodInfo invokeMethodInfo = typeof(FiscalPrinterLib.IFiscal).GetMethod("CerrarDNFH");
+            invokeMethodInfo.Invoke(this.ocx, paramsArray);
         }
 
         /// <summary>
@@ -1841,9 +1774,7 @@ namespace AxFiscalPrinterLib {
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("get_DocumentoDeReferencia", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string get_DocumentoDeReferenciaRet = default(string);
-            get_DocumentoDeReferenciaRet = this.ocx.get_DocumentoDeReferencia(linea);
-            return get_DocumentoDeReferenciaRet;
+            return this.ocx.get_DocumentoDeReferencia(linea);
         }
         
         /// <summary>
@@ -1866,9 +1797,7 @@ namespace AxFiscalPrinterLib {
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("get_IndicadorFiscal", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool get_IndicadorFiscalRet = default(bool);
-            get_IndicadorFiscalRet = this.ocx.get_IndicadorFiscal(flag);
-            return get_IndicadorFiscalRet;
+            return this.ocx.get_IndicadorFiscal(flag);
         }
         
         /// <summary>
@@ -1879,9 +1808,7 @@ namespace AxFiscalPrinterLib {
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("get_IndicadorImpresora", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool get_IndicadorImpresoraRet = default(bool);
-            get_IndicadorImpresoraRet = this.ocx.get_IndicadorImpresora(flag);
-            return get_IndicadorImpresoraRet;
+            return this.ocx.get_IndicadorImpresora(flag);
         }
         
         /// <summary>
@@ -1895,11 +1822,8 @@ namespace AxFiscalPrinterLib {
             }
             object[] paramsArray = new object[1];
             paramsArray[0] = System.Reflection.Missing.Value;
-            object[] temp0 = paramsArray;
-            object[] paramsArray0 = temp0;
-            Type paramTypesArray = typeof(FiscalPrinterLib.IFiscal);
-            MethodInfo invokeMethodInfo = paramTypesArray.GetMethod("AutodetectarControlador");
-            invokeMethodInfo.Invoke(this.ocx, paramsArray0);
+            MethodInfo invokeMethodInfo = typeof(FiscalPrinterLib.IFiscal).GetMethod("AutodetectarControlador");
+            invokeMethodInfo.Invoke(this.ocx, paramsArray);
         }
 
         /// <summary>
@@ -1952,11 +1876,8 @@ namespace AxFiscalPrinterLib {
             paramsArray[2] = tipoDocumento;
             paramsArray[3] = responsabilidadIVA;
             paramsArray[4] = System.Reflection.Missing.Value;
-            object[] temp0 = paramsArray;
-            object[] paramsArray0 = temp0;
-            Type paramTypesArray = typeof(FiscalPrinterLib.IFiscal);
-            MethodInfo invokeMethodInfo = paramTypesArray.GetMethod("DatosCliente");
-            invokeMethodInfo.Invoke(this.ocx, paramsArray0);
+            MethodInfo invokeMethodInfo = typeof(FiscalPrinterLib.IFiscal).GetMethod("DatosCliente");
+            invokeMethodInfo.Invoke(this.ocx, paramsArray);
         }
 
         /// <summary>
@@ -2113,9 +2034,7 @@ namespace AxFiscalPrinterLib {
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("get_Respuesta", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string get_RespuestaRet = default(string);
-            get_RespuestaRet = this.ocx.get_Respuesta(campo);
-            return get_RespuestaRet;
+            return this.ocx.get_Respuesta(campo);
         }
         
         /// <summary>
@@ -2137,9 +2056,7 @@ namespace AxFiscalPrinterLib {
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DescripcionStatusFiscal", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string DescripcionStatusFiscalRet = default(string);
-            DescripcionStatusFiscalRet = this.ocx.DescripcionStatusFiscal(numero);
-            return DescripcionStatusFiscalRet;
+            return this.ocx.DescripcionStatusFiscal(numero);
         }
         
         /// <summary>
@@ -2150,9 +2067,7 @@ namespace AxFiscalPrinterLib {
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DescripcionStatusImpresor", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string DescripcionStatusImpresorRet = default(string);
-            DescripcionStatusImpresorRet = this.ocx.DescripcionStatusImpresor(numero);
-            return DescripcionStatusImpresorRet;
+            return this.ocx.DescripcionStatusImpresor(numero);
         }
         
         /// <summary>
@@ -2173,11 +2088,8 @@ namespace AxFiscalPrinterLib {
             paramsArray[5] = System.Reflection.Missing.Value;
             paramsArray[6] = System.Reflection.Missing.Value;
             paramsArray[7] = System.Reflection.Missing.Value;
-            object[] temp0 = paramsArray;
-            object[] paramsArray0 = temp0;
-            Type paramTypesArray = typeof(FiscalPrinterLib.IFiscal);
-            MethodInfo invokeMethodInfo = paramTypesArray.GetMethod("ObtenerDatosDeInicializacion");
-            invokeMethodInfo.Invoke(this.ocx, paramsArray0);
+            MethodInfo invokeMethodInfo = typeof(FiscalPrinterLib.IFiscal).GetMethod("ObtenerDatosDeInicializacion");
+            invokeMethodInfo.Invoke(this.ocx, paramsArray);
         }
 
         /// <summary>
@@ -2203,11 +2115,8 @@ namespace AxFiscalPrinterLib {
             object[] paramsArray = new object[2];
             paramsArray[0] = System.Reflection.Missing.Value;
             paramsArray[1] = System.Reflection.Missing.Value;
-            object[] temp0 = paramsArray;
-            object[] paramsArray0 = temp0;
-            Type paramTypesArray = typeof(FiscalPrinterLib.IFiscal);
-            MethodInfo invokeMethodInfo = paramTypesArray.GetMethod("CapacidadRestante");
-            invokeMethodInfo.Invoke(this.ocx, paramsArray0);
+            MethodInfo invokeMethodInfo = typeof(FiscalPrinterLib.IFiscal).GetMethod("CapacidadRestante");
+            invokeMethodInfo.Invoke(this.ocx, paramsArray);
         }
 
         /// <summary>
@@ -2289,11 +2198,8 @@ namespace AxFiscalPrinterLib {
             paramsArray[16] = copias;
             paramsArray[17] = System.Reflection.Missing.Value;
             paramsArray[18] = System.Reflection.Missing.Value;
-            object[] temp0 = paramsArray;
-            object[] paramsArray0 = temp0;
-            Type paramTypesArray = typeof(FiscalPrinterLib.IFiscal);
-            MethodInfo invokeMethodInfo = paramTypesArray.GetMethod("ImprimirVoucher");
-            invokeMethodInfo.Invoke(this.ocx, paramsArray0);
+            MethodInfo invokeMethodInfo = typeof(FiscalPrinterLib.IFiscal).GetMethod("ImprimirVoucher");
+            invokeMethodInfo.Invoke(this.ocx, paramsArray);
         }
 
         /// <summary>
@@ -2353,9 +2259,7 @@ namespace AxFiscalPrinterLib {
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("Recibir", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string RecibirRet = default(string);
-            RecibirRet = this.ocx.Recibir();
-            return RecibirRet;
+            return this.ocx.Recibir();
         }
         
         /// <summary>
@@ -2382,11 +2286,8 @@ namespace AxFiscalPrinterLib {
             object[] paramsArray = new object[2];
             paramsArray[0] = System.Reflection.Missing.Value;
             paramsArray[1] = System.Reflection.Missing.Value;
-            object[] temp0 = paramsArray;
-            object[] paramsArray0 = temp0;
-            Type paramTypesArray = typeof(FiscalPrinterLib.IFiscal);
-            MethodInfo invokeMethodInfo = paramTypesArray.GetMethod("CerrarComprobanteFiscal");
-            invokeMethodInfo.Invoke(this.ocx, paramsArray0);
+            MethodInfo invokeMethodInfo = typeof(FiscalPrinterLib.IFiscal).GetMethod("CerrarComprobanteFiscal");
+            invokeMethodInfo.Invoke(this.ocx, paramsArray);
         }
 
         /// <summary>
@@ -2448,11 +2349,8 @@ namespace AxFiscalPrinterLib {
             paramsArray[1] = monto;
             paramsArray[2] = System.Reflection.Missing.Value;
             paramsArray[3] = System.Reflection.Missing.Value;
-            object[] temp0 = paramsArray;
-            object[] paramsArray0 = temp0;
-            Type paramTypesArray = typeof(FiscalPrinterLib.IFiscal);
-            MethodInfo invokeMethodInfo = paramTypesArray.GetMethod("ImprimirPago");
-            invokeMethodInfo.Invoke(this.ocx, paramsArray0);
+            MethodInfo invokeMethodInfo = typeof(FiscalPrinterLib.IFiscal).GetMethod("ImprimirPago");
+            invokeMethodInfo.Invoke(this.ocx, paramsArray);
         }
 
         /// <summary>
@@ -2476,11 +2374,8 @@ namespace AxFiscalPrinterLib {
             }
             object[] paramsArray = new object[1];
             paramsArray[0] = System.Reflection.Missing.Value;
-            object[] temp0 = paramsArray;
-            object[] paramsArray0 = temp0;
-            Type paramTypesArray = typeof(FiscalPrinterLib.IFiscal);
-            MethodInfo invokeMethodInfo = paramTypesArray.GetMethod("AbrirComprobanteNoFiscal");
-            invokeMethodInfo.Invoke(this.ocx, paramsArray0);
+            MethodInfo invokeMethodInfo = typeof(FiscalPrinterLib.IFiscal).GetMethod("AbrirComprobanteNoFiscal");
+            invokeMethodInfo.Invoke(this.ocx, paramsArray);
         }
 
         /// <summary>
@@ -2504,11 +2399,8 @@ namespace AxFiscalPrinterLib {
             }
             object[] paramsArray = new object[1];
             paramsArray[0] = System.Reflection.Missing.Value;
-            object[] temp0 = paramsArray;
-            object[] paramsArray0 = temp0;
-            Type paramTypesArray = typeof(FiscalPrinterLib.IFiscal);
-            MethodInfo invokeMethodInfo = paramTypesArray.GetMethod("CerrarComprobanteNoFiscal");
-            invokeMethodInfo.Invoke(this.ocx, paramsArray0);
+            MethodInfo invokeMethodInfo = typeof(FiscalPrinterLib.IFiscal).GetMethod("CerrarComprobanteNoFiscal");
+            invokeMethodInfo.Invoke(this.ocx, paramsArray);
         }
 
         /// <summary>
@@ -2568,11 +2460,8 @@ namespace AxFiscalPrinterLib {
             paramsArray[22] = System.Reflection.Missing.Value;
             paramsArray[23] = System.Reflection.Missing.Value;
             paramsArray[24] = System.Reflection.Missing.Value;
-            object[] temp0 = paramsArray;
-            object[] paramsArray0 = temp0;
-            Type paramTypesArray = typeof(FiscalPrinterLib.IFiscal);
-            MethodInfo invokeMethodInfo = paramTypesArray.GetMethod("ReporteZ");
-            invokeMethodInfo.Invoke(this.ocx, paramsArray0);
+            MethodInfo invokeMethodInfo = typeof(FiscalPrinterLib.IFiscal).GetMethod("ReporteZ");
+            invokeMethodInfo.Invoke(this.ocx, paramsArray);
         }
 
         /// <summary>
@@ -2621,11 +2510,8 @@ namespace AxFiscalPrinterLib {
             paramsArray[22] = System.Reflection.Missing.Value;
             paramsArray[23] = System.Reflection.Missing.Value;
             paramsArray[24] = System.Reflection.Missing.Value;
-            object[] temp0 = paramsArray;
-            object[] paramsArray0 = temp0;
-            Type paramTypesArray = typeof(FiscalPrinterLib.IFiscal);
-            MethodInfo invokeMethodInfo = paramTypesArray.GetMethod("ReporteX");
-            invokeMethodInfo.Invoke(this.ocx, paramsArray0);
+            MethodInfo invokeMethodInfo = typeof(FiscalPrinterLib.IFiscal).GetMethod("ReporteX");
+            invokeMethodInfo.Invoke(this.ocx, paramsArray);
         }
 
         /// <summary>
