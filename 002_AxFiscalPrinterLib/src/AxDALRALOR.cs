@@ -10,7 +10,6 @@
  * the internal RaiseOn methods fire this class's public events.
  */
 using System;
-using Microsoft.CSharp;
 using System.ComponentModel;
 using System.Runtime.InteropServices;
 using System.Reflection;
