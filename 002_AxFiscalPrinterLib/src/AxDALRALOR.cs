@@ -68,7 +68,7 @@ namespace AxFiscalPrinterLib {
             // Each access crosses into the COM control; the wrapper keeps no cached copy, so two
             // reads can differ if the control's state changes between them.
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     // Gives a descriptive InvalidActiveXStateException tagged PropertyGet instead
                     // of a NullReferenceException when the control is not attached yet. The setter
@@ -78,7 +78,7 @@ namespace AxFiscalPrinterLib {
                 return this.ocx.Puerto;
             }
             set {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("Puerto", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertySet);
                 }
@@ -96,14 +96,14 @@ namespace AxFiscalPrinterLib {
         public virtual bool DescripcionesLargas {
 
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DescripcionesLargas", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
                 return this.ocx.DescripcionesLargas;
             }
             set {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DescripcionesLargas", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertySet);
                 }
@@ -119,14 +119,14 @@ namespace AxFiscalPrinterLib {
         public virtual FiscalPrinterLib.ModelosDeImpresoras Modelo {
 
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("Modelo", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
                 return this.ocx.Modelo;
             }
             set {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("Modelo", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertySet);
                 }
@@ -141,14 +141,14 @@ namespace AxFiscalPrinterLib {
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), DispId(7)]
         public virtual bool UsarASCII {
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("UsarASCII", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
                 return this.ocx.UsarASCII;
             }
             set {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("UsarASCII", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertySet);
                 }
@@ -162,14 +162,14 @@ namespace AxFiscalPrinterLib {
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), DispId(11)]
         public virtual bool kIVA {
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("kIVA", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
                 return this.ocx.kIVA;
             }
             set {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("kIVA", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertySet);
                 }
@@ -183,14 +183,14 @@ namespace AxFiscalPrinterLib {
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), DispId(18)]
         public virtual bool UsarDisplay {
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("UsarDisplay", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
                 return this.ocx.UsarDisplay;
             }
             set {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("UsarDisplay", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertySet);
                 }
@@ -205,7 +205,7 @@ namespace AxFiscalPrinterLib {
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), DispId(21)]
         public virtual bool HuboFaltaPapel {
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("HuboFaltaPapel", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
@@ -220,7 +220,7 @@ namespace AxFiscalPrinterLib {
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), DispId(22)]
         public virtual bool HuboErrorMecanico {
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("HuboErrorMecanico", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
@@ -234,7 +234,7 @@ namespace AxFiscalPrinterLib {
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), DispId(23)]
         public virtual bool HuboErrorFiscal {
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("HuboErrorFiscal", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
@@ -250,14 +250,14 @@ namespace AxFiscalPrinterLib {
         public virtual bool EventosIndividuales {
 
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("EventosIndividuales", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
                 return this.ocx.EventosIndividuales;
             }
             set {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("EventosIndividuales", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertySet);
                 }
@@ -272,7 +272,7 @@ namespace AxFiscalPrinterLib {
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), DispId(25)]
         public virtual bool CajonAbierto {
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CajonAbierto", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
@@ -287,14 +287,14 @@ namespace AxFiscalPrinterLib {
         public virtual bool PrecioBase {
 
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("PrecioBase", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
                 return this.ocx.PrecioBase;
             }
             set {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("PrecioBase", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertySet);
                 }
@@ -309,14 +309,14 @@ namespace AxFiscalPrinterLib {
         public virtual bool ImpuestoInternoFijo {
 
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ImpuestoInternoFijo", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
                 return this.ocx.ImpuestoInternoFijo;
             }
             set {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ImpuestoInternoFijo", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertySet);
                 }
@@ -332,14 +332,14 @@ namespace AxFiscalPrinterLib {
         public virtual System.DateTime FechaHoraFiscal {
 
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("FechaHoraFiscal", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
                 return this.ocx.FechaHoraFiscal;
             }
             set {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("FechaHoraFiscal", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertySet);
                 }
@@ -353,7 +353,7 @@ namespace AxFiscalPrinterLib {
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), DispId(62)]
         public virtual int UltimoDocumentoFiscalBC {
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("UltimoDocumentoFiscalBC", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
@@ -367,7 +367,7 @@ namespace AxFiscalPrinterLib {
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), DispId(63)]
         public virtual int UltimoDocumentoFiscalA {
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("UltimoDocumentoFiscalA", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
@@ -381,7 +381,7 @@ namespace AxFiscalPrinterLib {
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), DispId(65)]
         public virtual int ContadorImpresoraOcupada {
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ContadorImpresoraOcupada", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
@@ -396,7 +396,7 @@ namespace AxFiscalPrinterLib {
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), DispId(82)]
         public virtual int EstadoControlador {
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("EstadoControlador", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
@@ -411,7 +411,7 @@ namespace AxFiscalPrinterLib {
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), DispId(83)]
         public virtual string DescripcionEstadoControlador {
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DescripcionEstadoControlador", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
@@ -427,14 +427,14 @@ namespace AxFiscalPrinterLib {
         public virtual int Baudios {
 
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("Baudios", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
                 return this.ocx.Baudios;
             }
             set {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("Baudios", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertySet);
                 }
@@ -449,14 +449,14 @@ namespace AxFiscalPrinterLib {
         public virtual bool ImpuestoInternoPorMonto {
 
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ImpuestoInternoPorMonto", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
                 return this.ocx.ImpuestoInternoPorMonto;
             }
             set {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ImpuestoInternoPorMonto", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertySet);
                 }
@@ -471,14 +471,14 @@ namespace AxFiscalPrinterLib {
         public virtual bool ReintentoConstante {
 
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ReintentoConstante", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
                 return this.ocx.ReintentoConstante;
             }
             set {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ReintentoConstante", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertySet);
                 }
@@ -493,14 +493,14 @@ namespace AxFiscalPrinterLib {
         public virtual bool ModoStatPrn {
 
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ModoStatPrn", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
                 return this.ocx.ModoStatPrn;
             }
             set {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ModoStatPrn", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertySet);
                 }
@@ -514,7 +514,7 @@ namespace AxFiscalPrinterLib {
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), DispId(99)]
         public virtual bool HuboStatPrn {
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("HuboStatPrn", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
@@ -530,14 +530,14 @@ namespace AxFiscalPrinterLib {
         public virtual FiscalPrinterLib.TiposDeTransporte Transporte {
 
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("Transporte", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
                 return this.ocx.Transporte;
             }
             set {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("Transporte", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertySet);
                 }
@@ -553,14 +553,14 @@ namespace AxFiscalPrinterLib {
         public virtual string DireccionIP {
 
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DireccionIP", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
                 return this.ocx.DireccionIP;
             }
             set {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DireccionIP", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertySet);
                 }
@@ -574,7 +574,7 @@ namespace AxFiscalPrinterLib {
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), DispId(103)]
         public virtual bool SoportaStatPRN {
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("SoportaStatPRN", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
@@ -589,7 +589,7 @@ namespace AxFiscalPrinterLib {
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), DispId(104)]
         public virtual string Version {
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("Version", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
@@ -604,14 +604,14 @@ namespace AxFiscalPrinterLib {
         public virtual bool VerificacionCompletaDeErrores {
 
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("VerificacionCompletaDeErrores", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
                 return this.ocx.VerificacionCompletaDeErrores;
             }
             set {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("VerificacionCompletaDeErrores", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertySet);
                 }
@@ -626,7 +626,7 @@ namespace AxFiscalPrinterLib {
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), DispId(106)]
         public virtual FiscalPrinterLib.Documentos DocumentoEnCurso {
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DocumentoEnCurso", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
@@ -641,7 +641,7 @@ namespace AxFiscalPrinterLib {
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), DispId(107)]
         public virtual string DescripcionDocumentoEnCurso {
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DescripcionDocumentoEnCurso", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
@@ -655,7 +655,7 @@ namespace AxFiscalPrinterLib {
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), DispId(108)]
         public virtual bool UltimoDocumentoFueCancelado {
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("UltimoDocumentoFueCancelado", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
@@ -669,7 +669,7 @@ namespace AxFiscalPrinterLib {
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), DispId(109)]
         public virtual int UltimaNotaCreditoBC {
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("UltimaNotaCreditoBC", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
@@ -683,7 +683,7 @@ namespace AxFiscalPrinterLib {
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), DispId(110)]
         public virtual int UltimaNotaCreditoA {
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("UltimaNotaCreditoA", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
@@ -697,7 +697,7 @@ namespace AxFiscalPrinterLib {
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), DispId(111)]
         public virtual int UltimoRemito {
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("UltimoRemito", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
@@ -711,7 +711,7 @@ namespace AxFiscalPrinterLib {
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), DispId(112)]
         public virtual int PrimerNumeroDeDocumentoActual {
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("PrimerNumeroDeDocumentoActual", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
@@ -725,7 +725,7 @@ namespace AxFiscalPrinterLib {
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), DispId(113)]
         public virtual int PaginasDeUltimoDocumento {
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("PaginasDeUltimoDocumento", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
@@ -740,14 +740,14 @@ namespace AxFiscalPrinterLib {
         public virtual int Reintentos {
 
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("Reintentos", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
                 return this.ocx.Reintentos;
             }
             set {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("Reintentos", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertySet);
                 }
@@ -763,14 +763,14 @@ namespace AxFiscalPrinterLib {
         public virtual int TiempoDeEspera {
 
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("TiempoDeEspera", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
                 return this.ocx.TiempoDeEspera;
             }
             set {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("TiempoDeEspera", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertySet);
                 }
@@ -785,7 +785,7 @@ namespace AxFiscalPrinterLib {
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), DispId(130)]
         public virtual string DobleAncho {
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DobleAncho", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
@@ -800,14 +800,14 @@ namespace AxFiscalPrinterLib {
         public virtual FiscalPrinterLib.TiposDeResumenIVA ResumenIVA {
 
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ResumenIVA", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
                 return this.ocx.ResumenIVA;
             }
             set {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ResumenIVA", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertySet);
                 }
@@ -822,14 +822,14 @@ namespace AxFiscalPrinterLib {
         public virtual int Interlineado {
 
             get {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("Interlineado", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
                 return this.ocx.Interlineado;
             }
             set {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("Interlineado", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertySet);
                 }
@@ -843,7 +843,7 @@ namespace AxFiscalPrinterLib {
         /// Missing.Value, which COM interop sends as an omitted optional argument.
         /// </summary>
         public virtual void ImprimirInfoEnDNFH(int iDCampo, string texto) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ImprimirInfoEnDNFH", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -866,7 +866,7 @@ namespace AxFiscalPrinterLib {
         /// value or pass Missing.Value itself, and exceptions arrive unwrapped.
         /// </summary>
         public virtual void ImprimirInfoEnDNFH(int iDCampo, string texto, object cantidad) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ImprimirInfoEnDNFH", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -878,7 +878,7 @@ namespace AxFiscalPrinterLib {
         /// this wrapper.
         /// </summary>
         public virtual void CambiarCodigoIngresosBrutos(string codigo) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CambiarCodigoIngresosBrutos", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -889,7 +889,7 @@ namespace AxFiscalPrinterLib {
         /// Passes the full DateTime, time of day included; nothing here truncates it to a date.
         /// </summary>
         public virtual void CambiarFechaInicioActividades(System.DateTime fecha) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CambiarFechaInicioActividades", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -900,7 +900,7 @@ namespace AxFiscalPrinterLib {
         /// Returns the control's own answer.
         /// </summary>
         public virtual bool VerificarModelo() {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("VerificarModelo", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -912,7 +912,7 @@ namespace AxFiscalPrinterLib {
         /// interop exception, not as a return code.
         /// </summary>
         public virtual void AutodetectarModelo() {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("AutodetectarModelo", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -925,7 +925,7 @@ namespace AxFiscalPrinterLib {
         /// discarded with it.
         /// </summary>
         public virtual void ObtenerConfiguracion() {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ObtenerConfiguracion", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -957,7 +957,7 @@ namespace AxFiscalPrinterLib {
         /// the short form leaves empty.
         /// </summary>
         public virtual void ObtenerConfiguracion(out object limiteConsumidorFinal, out object limiteTicketFactura, out object porcentajeIVANoInscripto, out object numeroDeCopiasMaximo, out object imprimeCambio, out object imprimeLeyendasOpcionales, out object tipoDeCorte, out object imprimeMarco, out object reImprimeDocumentos, out object descripcionDelMedioDePago, out object sonido, out object altoHoja, out object anchoHoja, out object estacionImpresionReportesXZ, out object modoImpresion, out object chequeoDesbordeCompleto, out object chequeoTapaAbierta) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ObtenerConfiguracion", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -969,7 +969,7 @@ namespace AxFiscalPrinterLib {
         /// results come from the control; this wrapper adds no calculation.
         /// </summary>
         public virtual bool LeerIVA(FiscalPrinterLib.DocumentosIVA documento, out double alicuota, out double montoIVA, out double impuestosInternos, out double iVANoInscripto, out double baseImponible) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("LeerIVA", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -981,7 +981,7 @@ namespace AxFiscalPrinterLib {
         /// unchanged.
         /// </summary>
         public virtual bool LeerPercepcionesPorIVA(FiscalPrinterLib.DocumentosIVA documento, out double alicuota, out double montoPercepcion) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("LeerPercepcionesPorIVA", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -992,7 +992,7 @@ namespace AxFiscalPrinterLib {
         /// Returns the control's bool and a single amount for the given document kind.
         /// </summary>
         public virtual bool LeerPercepcionesGenerales(FiscalPrinterLib.DocumentosIVA documento, out double montoPercepcion) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("LeerPercepcionesGenerales", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1004,7 +1004,7 @@ namespace AxFiscalPrinterLib {
         /// result.
         /// </summary>
         public virtual void LeerMontoTotal(FiscalPrinterLib.DocumentosIVA documento, out double montoTotal) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("LeerMontoTotal", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1016,7 +1016,7 @@ namespace AxFiscalPrinterLib {
         /// query reaches the caller. Use the four-out overload to read them.
         /// </summary>
         public virtual void ObtenerCAIUltimoDocumentoA() {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ObtenerCAIUltimoDocumentoA", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1034,7 +1034,7 @@ namespace AxFiscalPrinterLib {
         /// cAI.
         /// </summary>
         public virtual void ObtenerCAIUltimoDocumentoA(out object documento, out object primerNumero, out object ultimoNumero, out object cAI) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ObtenerCAIUltimoDocumentoA", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1047,7 +1047,7 @@ namespace AxFiscalPrinterLib {
         /// result could not be unboxed and would throw at that cast.
         /// </summary>
         public virtual bool Capacidades(FiscalPrinterLib.CapacidadesSoportadas capacidad) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("Capacidades", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1056,7 +1056,7 @@ namespace AxFiscalPrinterLib {
             paramsArray[1] = System.Reflection.Missing.Value;
             paramsArray[2] = System.Reflection.Missing.Value;
             MethodInfo invokeMethodInfo = typeof(FiscalPrinterLib.IFiscal).GetMethod("Capacidades");
-            return ((bool)(invokeMethodInfo.Invoke(this.ocx, paramsArray)));
+            return (bool)invokeMethodInfo.Invoke(this.ocx, paramsArray);
         }
 
         /// <summary>
@@ -1064,7 +1064,7 @@ namespace AxFiscalPrinterLib {
         /// variant the control returns, and the bool is returned unchanged.
         /// </summary>
         public virtual bool Capacidades(FiscalPrinterLib.CapacidadesSoportadas capacidad, object subCapacidad, out object resultado) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("Capacidades", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1077,7 +1077,7 @@ namespace AxFiscalPrinterLib {
         /// control.
         /// </summary>
         public virtual string get_NombreDeFantasia(int linea) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("get_NombreDeFantasia", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1089,7 +1089,7 @@ namespace AxFiscalPrinterLib {
         /// linea.
         /// </summary>
         public virtual void set_NombreDeFantasia(int linea, string pVal) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("set_NombreDeFantasia", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1100,7 +1100,7 @@ namespace AxFiscalPrinterLib {
         /// Returns the control's bool plus a description string and an amount, read in one call.
         /// </summary>
         public virtual bool LeerPercepcionesPorDescripcion(FiscalPrinterLib.DocumentosIVA documento, out string descripcion, out double montoPercepcion) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("LeerPercepcionesPorDescripcion", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1113,7 +1113,7 @@ namespace AxFiscalPrinterLib {
         /// unavailable from this form.
         /// </summary>
         public virtual void DevolverPago(string descripcion, double monto) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DevolverPago", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1131,7 +1131,7 @@ namespace AxFiscalPrinterLib {
         /// descripcionAdicional may be Missing.Value.
         /// </summary>
         public virtual void DevolverPago(string descripcion, double monto, object descripcionAdicional, out object restoPorPagar) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DevolverPago", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1143,7 +1143,7 @@ namespace AxFiscalPrinterLib {
         /// without any error from this wrapper.
         /// </summary>
         public virtual void BorrarFantasiaEncabezadoCola(bool borrarFantasia, bool borrarEncabezado, bool borrarCola) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("BorrarFantasiaEncabezadoCola", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1154,7 +1154,7 @@ namespace AxFiscalPrinterLib {
         /// Parameterless direct call with no local state to update.
         /// </summary>
         public virtual void BorrarDocumentoDeReferencia() {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("BorrarDocumentoDeReferencia", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1165,7 +1165,7 @@ namespace AxFiscalPrinterLib {
         /// Parameterless direct call, forwarded as is.
         /// </summary>
         public virtual void ApagarIndicadorDeTambor() {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ApagarIndicadorDeTambor", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1177,7 +1177,7 @@ namespace AxFiscalPrinterLib {
         /// returns nothing.
         /// </summary>
         public virtual void EstadoInternoImpresor() {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("EstadoInternoImpresor", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1192,7 +1192,7 @@ namespace AxFiscalPrinterLib {
         /// estado and descripcion come back as boxed variants the caller must convert.
         /// </summary>
         public virtual void EstadoInternoImpresor(out object estado, out object descripcion) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("EstadoInternoImpresor", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1203,7 +1203,7 @@ namespace AxFiscalPrinterLib {
         /// Forwards a single bool that is applied by the control.
         /// </summary>
         public virtual void ImprimirFirmaOpcionalEnCierreDNFH(bool imprimeFirma) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ImprimirFirmaOpcionalEnCierreDNFH", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1216,7 +1216,7 @@ namespace AxFiscalPrinterLib {
         /// Missing} with 17 Missing entries.
         /// </summary>
         public virtual void ReporteZIndividualPorNumero(int numero) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ReporteZIndividualPorNumero", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1248,7 +1248,7 @@ namespace AxFiscalPrinterLib {
         /// The COM call fills them all at once.
         /// </summary>
         public virtual void ReporteZIndividualPorNumero(int numero, out object fechaZeta, out object numeroZeta, out object ultimoDocFiscalBC, out object ultimoDocFiscalA, out object montoVentasDocFiscal, out object montoIVADocFiscal, out object montoImpInternosDocFiscal, out object montoPercepcionesDocFiscal, out object montoIVANoInscriptoDocFiscal, out object ultimaNotaCreditoBC, out object ultimaNotaCreditoA, out object montoVentasNotaCredito, out object montoIVANotaCredito, out object montoImpInternosNotaCredito, out object montoPercepcionesNotaCredito, out object montoIVANoInscriptoNotaCredito, out object ultimoRemito) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ReporteZIndividualPorNumero", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1259,7 +1259,7 @@ namespace AxFiscalPrinterLib {
         /// Same 18-slot layout as the by-number form, with fecha in slot 0 in place of numero.
         /// </summary>
         public virtual void ReporteZIndividualPorFecha(System.DateTime fecha) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ReporteZIndividualPorFecha", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1290,7 +1290,7 @@ namespace AxFiscalPrinterLib {
         /// Same 17 outs as ReporteZIndividualPorNumero; only the selector, a DateTime, differs.
         /// </summary>
         public virtual void ReporteZIndividualPorFecha(System.DateTime fecha, out object fechaZeta, out object numeroZeta, out object ultimoDocFiscalBC, out object ultimoDocFiscalA, out object montoVentasDocFiscal, out object montoIVADocFiscal, out object montoImpInternosDocFiscal, out object montoPercepcionesDocFiscal, out object montoIVANoInscriptoDocFiscal, out object ultimaNotaCreditoBC, out object ultimaNotaCreditoA, out object montoVentasNotaCredito, out object montoIVANotaCredito, out object montoImpInternosNotaCredito, out object montoPercepcionesNotaCredito, out object montoIVANoInscriptoNotaCredito, out object ultimoRemito) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ReporteZIndividualPorFecha", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1302,7 +1302,7 @@ namespace AxFiscalPrinterLib {
         /// if at all, by the control.
         /// </summary>
         public virtual void CambiarResponsabilidadIVA(FiscalPrinterLib.TiposResponsabilidadImpresor responsabilidadIVA) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CambiarResponsabilidadIVA", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1313,7 +1313,7 @@ namespace AxFiscalPrinterLib {
         /// Unlike most reader methods, both outs are typed string, so no cast is needed.
         /// </summary>
         public virtual void ObtenerNombreDeFantasia(out string primeraLinea, out string segundaLinea) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ObtenerNombreDeFantasia", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1325,7 +1325,7 @@ namespace AxFiscalPrinterLib {
         /// call yields are discarded.
         /// </summary>
         public virtual void LeerMemoriaDeTrabajo() {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("LeerMemoriaDeTrabajo", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1362,7 +1362,7 @@ namespace AxFiscalPrinterLib {
         /// the order listed.
         /// </summary>
         public virtual void LeerMemoriaDeTrabajo(out object cantidadDFCancelados, out object cantidadDNFEmitidos, out object cantidadDFEmitidos, out object ultimoDocFiscalBC, out object ultimoDocFiscalA, out object montoVentasDocFiscal, out object montoIVADocFiscal, out object montoImpInternosDocFiscal, out object montoPercepcionesDocFiscal, out object montoIVANoInscriptoDocFiscal, out object ultimaNotaCreditoBC, out object ultimaNotaCreditoA, out object montoVentasNotaCredito, out object montoIVANotaCredito, out object montoImpInternosNotaCredito, out object montoPercepcionesNotaCredito, out object montoIVANoInscriptoNotaCredito, out object ultimoRemito, out object cantidadNCCanceladas, out object cantidadDFBCEmitidos, out object cantidadDFAEmitidos, out object cantidadNCBCEmitidas, out object cantidadNCAEmitidas) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("LeerMemoriaDeTrabajo", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1374,7 +1374,7 @@ namespace AxFiscalPrinterLib {
         /// inside the control.
         /// </summary>
         public virtual void ObtenerConfiguracionCompleta() {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ObtenerConfiguracionCompleta", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1386,7 +1386,7 @@ namespace AxFiscalPrinterLib {
         /// optional arguments for the control to handle.
         /// </summary>
         public virtual void ConfigurarControladorCompleto(bool imprimir, bool defaults) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ConfigurarControladorCompleto", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1418,7 +1418,7 @@ namespace AxFiscalPrinterLib {
         /// and it has no counterpart for that method's two chequeo outputs.
         /// </summary>
         public virtual void ConfigurarControladorCompleto(bool imprimir, bool defaults, object limiteConsumidorFinal, object limiteTicketFactura, object porcentajeIVANoInscripto, object numeroDeCopias, object imprimeCambio, object imprimeLeyendasOpcionales, object tipoDeCorte, object imprimeMarco, object reImprimeDocumentos, object descripcionDelMedioDePago, object sonido, object altoHoja, object anchoHoja, object estacionImpresionReportesXZ, object modoImpresion) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ConfigurarControladorCompleto", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1430,7 +1430,7 @@ namespace AxFiscalPrinterLib {
         /// of variants. No argument can be left out.
         /// </summary>
         public virtual void ConfigurarControladorPorBloque(double limiteConsFinal, double limiteTiqueFactura, double porcentajeIVANoIns, FiscalPrinterLib.NumeroDeCopias numeroCopias, bool impresionCambio, bool impresionLeyendasOpcionales, FiscalPrinterLib.TipoDeCorteDePapel cortePapel) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ConfigurarControladorPorBloque", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1441,7 +1441,7 @@ namespace AxFiscalPrinterLib {
         /// Parameterless direct call forwarded to the control.
         /// </summary>
         public virtual void ReComenzar() {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ReComenzar", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1453,7 +1453,7 @@ namespace AxFiscalPrinterLib {
         /// the control, not here.
         /// </summary>
         public virtual void Abortar() {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("Abortar", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1464,7 +1464,7 @@ namespace AxFiscalPrinterLib {
         /// Parameterless direct call forwarded to the control.
         /// </summary>
         public virtual void EnviarStatPrn() {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("EnviarStatPrn", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1475,7 +1475,7 @@ namespace AxFiscalPrinterLib {
         /// Indexed getter exposed as a method. linea is passed through with no bounds check.
         /// </summary>
         public virtual string get_Encabezado(int linea) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("get_Encabezado", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1486,7 +1486,7 @@ namespace AxFiscalPrinterLib {
         /// Indexed setter for the same property as get_Encabezado; pVal is forwarded unchanged.
         /// </summary>
         public virtual void set_Encabezado(int linea, string pVal) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("set_Encabezado", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1497,7 +1497,7 @@ namespace AxFiscalPrinterLib {
         /// Parameterless direct call. Any reply is not returned here; it stays with the control.
         /// </summary>
         public virtual void PedidoDeStatus() {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("PedidoDeStatus", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1509,7 +1509,7 @@ namespace AxFiscalPrinterLib {
         /// montoImpuestosInternos are omitted and their values lost.
         /// </summary>
         public virtual void Subtotal(bool imprime) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("Subtotal", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1529,7 +1529,7 @@ namespace AxFiscalPrinterLib {
         /// Returns six boxed values alongside the imprime flag, all filled by one COM call.
         /// </summary>
         public virtual void Subtotal(bool imprime, out object cantidadItemsVendidos, out object montoVentas, out object montoIVA, out object montoPagado, out object montoIVANoInscripto, out object montoImpuestosInternos) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("Subtotal", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1541,7 +1541,7 @@ namespace AxFiscalPrinterLib {
         /// independent forwarded call.
         /// </summary>
         public virtual void PedirPrimerIVA() {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("PedirPrimerIVA", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1553,7 +1553,7 @@ namespace AxFiscalPrinterLib {
         /// this wrapper.
         /// </summary>
         public virtual void PedirSiguienteIVA() {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("PedirSiguienteIVA", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1564,7 +1564,7 @@ namespace AxFiscalPrinterLib {
         /// Parameterless direct call forwarded to the control.
         /// </summary>
         public virtual void AbrirComprobanteNoFiscalEnSlip() {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("AbrirComprobanteNoFiscalEnSlip", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1576,7 +1576,7 @@ namespace AxFiscalPrinterLib {
         /// number.
         /// </summary>
         public virtual void BajaFiscal() {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("BajaFiscal", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1590,7 +1590,7 @@ namespace AxFiscalPrinterLib {
         /// numeroDeSerie is a variant and may be a value or Missing.Value.
         /// </summary>
         public virtual void BajaFiscal(object numeroDeSerie) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("BajaFiscal", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1602,7 +1602,7 @@ namespace AxFiscalPrinterLib {
         /// left to the control.
         /// </summary>
         public virtual void ConfigurarControlador(FiscalPrinterLib.ParametrosDeConfiguracion parametro, string valor) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ConfigurarControlador", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1614,7 +1614,7 @@ namespace AxFiscalPrinterLib {
         /// path shows up as a failure from the control.
         /// </summary>
         public virtual void CargarLogo(string archivoBMP) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CargarLogo", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1626,7 +1626,7 @@ namespace AxFiscalPrinterLib {
         /// values.
         /// </summary>
         public virtual void CambiarVelocidad(int velocidad) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CambiarVelocidad", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1637,7 +1637,7 @@ namespace AxFiscalPrinterLib {
         /// Returns the string the control provides.
         /// </summary>
         public virtual string ObtenerVersionDelControlador() {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ObtenerVersionDelControlador", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1648,7 +1648,7 @@ namespace AxFiscalPrinterLib {
         /// Forwards one detail string unchanged.
         /// </summary>
         public virtual void DetalleRecibo(string detalle) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DetalleRecibo", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1659,7 +1659,7 @@ namespace AxFiscalPrinterLib {
         /// Slot 0 carries tipo; identificacion is omitted.
         /// </summary>
         public virtual void AbrirDNFH(FiscalPrinterLib.DocumentosNoFiscales tipo) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("AbrirDNFH", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1674,7 +1674,7 @@ namespace AxFiscalPrinterLib {
         /// identificacion is a variant and may be a value or Missing.Value.
         /// </summary>
         public virtual void AbrirDNFH(FiscalPrinterLib.DocumentosNoFiscales tipo, object identificacion) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("AbrirDNFH", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1685,7 +1685,7 @@ namespace AxFiscalPrinterLib {
         /// Forwards a description and a double quantity with no rounding in .NET.
         /// </summary>
         public virtual void ImprimirItemEnRemito(string descripcion, double cantidad) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ImprimirItemEnRemito", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1697,7 +1697,7 @@ namespace AxFiscalPrinterLib {
         /// amounts.
         /// </summary>
         public virtual void ImprimirItemEnCuenta(System.DateTime fechaComprobante, string comprobante, string descripcion, double debe, double haber) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ImprimirItemEnCuenta", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1708,7 +1708,7 @@ namespace AxFiscalPrinterLib {
         /// Forwards a single detail string.
         /// </summary>
         public virtual void ImprimirItemEnCotizacion(string detalle) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ImprimirItemEnCotizacion", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1720,7 +1720,7 @@ namespace AxFiscalPrinterLib {
         /// this form.
         /// </summary>
         public virtual void CerrarDNFH() {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CerrarDNFH", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1735,7 +1735,7 @@ namespace AxFiscalPrinterLib {
         /// numero comes back as a boxed variant. copias may be Missing.Value.
         /// </summary>
         public virtual void CerrarDNFH(object copias, out object numero) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CerrarDNFH", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1746,7 +1746,7 @@ namespace AxFiscalPrinterLib {
         /// Parameterless direct call. Whether any document is open is not checked here.
         /// </summary>
         public virtual void CancelarComprobante() {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CancelarComprobante", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1757,7 +1757,7 @@ namespace AxFiscalPrinterLib {
         /// Parameterless direct call forwarded to the control.
         /// </summary>
         public virtual void ReimprimirComprobante() {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ReimprimirComprobante", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1769,7 +1769,7 @@ namespace AxFiscalPrinterLib {
         /// clears them through the control.
         /// </summary>
         public virtual string get_DocumentoDeReferencia(int linea) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("get_DocumentoDeReferencia", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1780,7 +1780,7 @@ namespace AxFiscalPrinterLib {
         /// Indexed setter; linea and pVal are forwarded unchanged.
         /// </summary>
         public virtual void set_DocumentoDeReferencia(int linea, string pVal) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("set_DocumentoDeReferencia", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1792,7 +1792,7 @@ namespace AxFiscalPrinterLib {
         /// passed through unchecked.
         /// </summary>
         public virtual bool get_IndicadorFiscal(int flag) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("get_IndicadorFiscal", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1803,7 +1803,7 @@ namespace AxFiscalPrinterLib {
         /// Same read-only indexed pattern as get_IndicadorFiscal, on a separate COM property.
         /// </summary>
         public virtual bool get_IndicadorImpresora(int flag) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("get_IndicadorImpresora", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1815,7 +1815,7 @@ namespace AxFiscalPrinterLib {
         /// port.
         /// </summary>
         public virtual void AutodetectarControlador() {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("AutodetectarControlador", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1830,7 +1830,7 @@ namespace AxFiscalPrinterLib {
         /// events this class exposes.
         /// </summary>
         public virtual void AutodetectarControlador(object puerto) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("AutodetectarControlador", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1842,7 +1842,7 @@ namespace AxFiscalPrinterLib {
         /// any other member can be used.
         /// </summary>
         public virtual void Comenzar() {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("Comenzar", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1854,7 +1854,7 @@ namespace AxFiscalPrinterLib {
         /// by AxHost through DetachSink and the control's lifetime.
         /// </summary>
         public virtual void Finalizar() {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("Finalizar", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1865,7 +1865,7 @@ namespace AxFiscalPrinterLib {
         /// Slots 0 to 3 carry the four given values; direccion in slot 4 is omitted.
         /// </summary>
         public virtual void DatosCliente(string nombre, string nroDocumento, FiscalPrinterLib.TiposDeDocumento tipoDocumento, FiscalPrinterLib.TiposDeResponsabilidades responsabilidadIVA) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DatosCliente", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1883,7 +1883,7 @@ namespace AxFiscalPrinterLib {
         /// direccion is a variant, and the other four arguments go unchanged to the control.
         /// </summary>
         public virtual void DatosCliente(string nombre, string nroDocumento, FiscalPrinterLib.TiposDeDocumento tipoDocumento, FiscalPrinterLib.TiposDeResponsabilidades responsabilidadIVA, object direccion) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DatosCliente", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1894,7 +1894,7 @@ namespace AxFiscalPrinterLib {
         /// Forwards a single amount.
         /// </summary>
         public virtual void EspecificarIVANoInscripto(double monto) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("EspecificarIVANoInscripto", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1905,7 +1905,7 @@ namespace AxFiscalPrinterLib {
         /// Forwards a name and an amount unchanged.
         /// </summary>
         public virtual void EspecificarPercepcionGlobal(string nombre, double monto) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("EspecificarPercepcionGlobal", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1916,7 +1916,7 @@ namespace AxFiscalPrinterLib {
         /// Forwards name, amount and rate as three separate values.
         /// </summary>
         public virtual void EspecificarPercepcionPorIVA(string nombre, double monto, double iVA) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("EspecificarPercepcionPorIVA", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1927,7 +1927,7 @@ namespace AxFiscalPrinterLib {
         /// Parameterless direct call forwarded to the control.
         /// </summary>
         public virtual void CortarComprobanteNoFiscal() {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CortarComprobanteNoFiscal", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1939,7 +1939,7 @@ namespace AxFiscalPrinterLib {
         /// hasta.
         /// </summary>
         public virtual void ReporteZPorFechas(System.DateTime desde, System.DateTime hasta, bool reporteGlobal) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ReporteZPorFechas", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1950,7 +1950,7 @@ namespace AxFiscalPrinterLib {
         /// Parameterless direct call. Any exception it raises reaches the caller unchanged.
         /// </summary>
         public virtual void TratarDeCancelarTodo() {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("TratarDeCancelarTodo", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1962,7 +1962,7 @@ namespace AxFiscalPrinterLib {
         /// reporteGlobal selects between report forms in the control.
         /// </summary>
         public virtual void ReporteZPorNumeros(int desde, int hasta, bool reporteGlobal) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ReporteZPorNumeros", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1973,7 +1973,7 @@ namespace AxFiscalPrinterLib {
         /// Forwards the text together with the chosen display target.
         /// </summary>
         public virtual void MostrarEnDisplay(string texto, FiscalPrinterLib.TiposDeDisplay destino) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("MostrarEnDisplay", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1984,7 +1984,7 @@ namespace AxFiscalPrinterLib {
         /// copias is a plain int with no range check.
         /// </summary>
         public virtual void DNFHFarmacias(int copias) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DNFHFarmacias", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -1995,7 +1995,7 @@ namespace AxFiscalPrinterLib {
         /// Same shape as DNFHFarmacias: a single int forwarded.
         /// </summary>
         public virtual void DNFHReparto(int copias) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DNFHReparto", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -2006,7 +2006,7 @@ namespace AxFiscalPrinterLib {
         /// lineas is forwarded as given, including zero or negative values.
         /// </summary>
         public virtual void AvanzarPapel(FiscalPrinterLib.TiposDePapel papel, int lineas) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("AvanzarPapel", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -2017,7 +2017,7 @@ namespace AxFiscalPrinterLib {
         /// enNegativo is forwarded as a flag; this wrapper does not change the sign of monto.
         /// </summary>
         public virtual void DescuentoGeneral(string descripcion, double monto, bool enNegativo) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DescuentoGeneral", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -2029,7 +2029,7 @@ namespace AxFiscalPrinterLib {
         /// string is returned unchanged.
         /// </summary>
         public virtual string get_Respuesta(int campo) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("get_Respuesta", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -2040,7 +2040,7 @@ namespace AxFiscalPrinterLib {
         /// Parameterless direct call. Nothing is returned through this wrapper.
         /// </summary>
         public virtual void ObtenerDatosDeConfiguracion() {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ObtenerDatosDeConfiguracion", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -2051,7 +2051,7 @@ namespace AxFiscalPrinterLib {
         /// Turns a status number into text by asking the control; no table is kept in .NET.
         /// </summary>
         public virtual string DescripcionStatusFiscal(int numero) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DescripcionStatusFiscal", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -2062,7 +2062,7 @@ namespace AxFiscalPrinterLib {
         /// Counterpart of DescripcionStatusFiscal for the other status word.
         /// </summary>
         public virtual string DescripcionStatusImpresor(int numero) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DescripcionStatusImpresor", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -2074,7 +2074,7 @@ namespace AxFiscalPrinterLib {
         /// is discarded.
         /// </summary>
         public virtual void ObtenerDatosDeInicializacion() {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ObtenerDatosDeInicializacion", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -2096,7 +2096,7 @@ namespace AxFiscalPrinterLib {
         /// interface.
         /// </summary>
         public virtual void ObtenerDatosDeInicializacion(out object nroCUIT, out object razonSocial, out object nroSerie, out object fechaIncializacion, out object nroPOS, out object fechaIniActividades, out object codIngBrutos, out object respIVA) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ObtenerDatosDeInicializacion", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -2107,7 +2107,7 @@ namespace AxFiscalPrinterLib {
         /// Two omitted outs, so the capacity figures are discarded.
         /// </summary>
         public virtual void CapacidadRestante() {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CapacidadRestante", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -2123,7 +2123,7 @@ namespace AxFiscalPrinterLib {
         /// between them is left to the caller.
         /// </summary>
         public virtual void CapacidadRestante(out object totalCierresZeta, out object cierreZetaActual) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CapacidadRestante", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -2134,7 +2134,7 @@ namespace AxFiscalPrinterLib {
         /// Same arguments as DescuentoGeneral, forwarded to a different COM method.
         /// </summary>
         public virtual void DescuentoUltimoItem(string descripcion, double monto, bool enNegativo) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DescuentoUltimoItem", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -2146,7 +2146,7 @@ namespace AxFiscalPrinterLib {
         /// and raised separately from this call.
         /// </summary>
         public virtual void AbrirCajonDeDinero() {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("AbrirCajonDeDinero", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -2157,7 +2157,7 @@ namespace AxFiscalPrinterLib {
         /// Four arguments go through positionally: symbology enum, code text and two flags.
         /// </summary>
         public virtual void ImprimirCodigoDeBarras(FiscalPrinterLib.TiposDeCodigoDeBarras tipo, string codigo, bool imprimeNumeros, bool imprimeAhora) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ImprimirCodigoDeBarras", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -2171,7 +2171,7 @@ namespace AxFiscalPrinterLib {
         /// Missing.Value.
         /// </summary>
         public virtual void ImprimirVoucher(string nombreCliente, string nombreTarjeta, FiscalPrinterLib.TiposDeVouchers tipo, string numeroDeTarjeta, System.DateTime fechaDeVencimiento, FiscalPrinterLib.TiposDeTarjetas tipoTarjeta, int cuotas, string codigoDeComercio, int numeroDeTerminal, int numeroDeLote, int numero, FiscalPrinterLib.TiposDeIngresoDeTarjeta tipoIngreso, FiscalPrinterLib.TiposOperacionDeTarjeta tipoOperacion, int numeroAutorizacion, string monto, object numeroComprobanteAsociado, int copias) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ImprimirVoucher", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -2206,7 +2206,7 @@ namespace AxFiscalPrinterLib {
         /// order and types as the short form.
         /// </summary>
         public virtual void ImprimirVoucher(string nombreCliente, string nombreTarjeta, FiscalPrinterLib.TiposDeVouchers tipo, string numeroDeTarjeta, System.DateTime fechaDeVencimiento, FiscalPrinterLib.TiposDeTarjetas tipoTarjeta, int cuotas, string codigoDeComercio, int numeroDeTerminal, int numeroDeLote, int numero, FiscalPrinterLib.TiposDeIngresoDeTarjeta tipoIngreso, FiscalPrinterLib.TiposOperacionDeTarjeta tipoOperacion, int numeroAutorizacion, string monto, object numeroComprobanteAsociado, int copias, object vendedor, object estacion) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ImprimirVoucher", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -2218,7 +2218,7 @@ namespace AxFiscalPrinterLib {
         /// discount-kind enum.
         /// </summary>
         public virtual void DevolucionDescuento(string descripcion, double monto, double iVA, double impuestosInternos, bool enNegativo, FiscalPrinterLib.TiposDeDescuentos tipo) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("DevolucionDescuento", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -2230,7 +2230,7 @@ namespace AxFiscalPrinterLib {
         /// call.
         /// </summary>
         public virtual void EspecificarNombreDeFantasia(string primeraLinea, string segundaLinea) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("EspecificarNombreDeFantasia", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -2242,7 +2242,7 @@ namespace AxFiscalPrinterLib {
         /// command.
         /// </summary>
         public virtual void Enviar(string comando) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("Enviar", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -2254,7 +2254,7 @@ namespace AxFiscalPrinterLib {
         /// Enviar, so pairing a reply with its command is the caller's job.
         /// </summary>
         public virtual string Recibir() {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("Recibir", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -2266,7 +2266,7 @@ namespace AxFiscalPrinterLib {
         /// CerrarComprobanteFiscal deals with.
         /// </summary>
         public virtual void AbrirComprobanteFiscal(FiscalPrinterLib.DocumentosFiscales tipo) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("AbrirComprobanteFiscal", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -2278,7 +2278,7 @@ namespace AxFiscalPrinterLib {
         /// returned from this form.
         /// </summary>
         public virtual void CerrarComprobanteFiscal() {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CerrarComprobanteFiscal", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -2293,7 +2293,7 @@ namespace AxFiscalPrinterLib {
         /// numero comes back as a boxed variant; copias may be Missing.Value.
         /// </summary>
         public virtual void CerrarComprobanteFiscal(object copias, out object numero) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CerrarComprobanteFiscal", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -2305,7 +2305,7 @@ namespace AxFiscalPrinterLib {
         /// all doubles except the text.
         /// </summary>
         public virtual void ImprimirItem(string descripcion, double cantidad, double monto, double iVA, double impuestosInternos) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ImprimirItem", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -2316,7 +2316,7 @@ namespace AxFiscalPrinterLib {
         /// Forwards one line of text unchanged.
         /// </summary>
         public virtual void ImprimirTextoFiscal(string texto) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ImprimirTextoFiscal", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -2327,7 +2327,7 @@ namespace AxFiscalPrinterLib {
         /// Parameterless direct call to a COM method separate from CancelarComprobante.
         /// </summary>
         public virtual void CancelarComprobanteFiscal() {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CancelarComprobanteFiscal", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -2339,7 +2339,7 @@ namespace AxFiscalPrinterLib {
         /// balance is not reported back.
         /// </summary>
         public virtual void ImprimirPago(string descripcion, double monto) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ImprimirPago", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -2356,7 +2356,7 @@ namespace AxFiscalPrinterLib {
         /// restoPorPagar is returned as a boxed variant. descripcionAdicional may be Missing.Value.
         /// </summary>
         public virtual void ImprimirPago(string descripcion, double monto, object descripcionAdicional, out object restoPorPagar) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ImprimirPago", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -2367,7 +2367,7 @@ namespace AxFiscalPrinterLib {
         /// One slot with estacion omitted, leaving the choice to the control.
         /// </summary>
         public virtual void AbrirComprobanteNoFiscal() {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("AbrirComprobanteNoFiscal", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -2381,7 +2381,7 @@ namespace AxFiscalPrinterLib {
         /// estacion is a variant and may be a value or Missing.Value.
         /// </summary>
         public virtual void AbrirComprobanteNoFiscal(object estacion) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("AbrirComprobanteNoFiscal", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -2392,7 +2392,7 @@ namespace AxFiscalPrinterLib {
         /// One slot with copias omitted.
         /// </summary>
         public virtual void CerrarComprobanteNoFiscal() {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CerrarComprobanteNoFiscal", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -2406,7 +2406,7 @@ namespace AxFiscalPrinterLib {
         /// copias is a variant forwarded unchanged.
         /// </summary>
         public virtual void CerrarComprobanteNoFiscal(object copias) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CerrarComprobanteNoFiscal", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -2417,7 +2417,7 @@ namespace AxFiscalPrinterLib {
         /// Forwards one line of text unchanged.
         /// </summary>
         public virtual void ImprimirTextoNoFiscal(string texto) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ImprimirTextoNoFiscal", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -2429,7 +2429,7 @@ namespace AxFiscalPrinterLib {
         /// cantidadNCAEmitidas, so the report's figures are discarded.
         /// </summary>
         public virtual void ReporteZ() {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ReporteZ", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -2468,7 +2468,7 @@ namespace AxFiscalPrinterLib {
         /// order is exactly as declared.
         /// </summary>
         public virtual void ReporteZ(out object numeroZeta, out object cantidadDFCancelados, out object cantidadDNFHEmitidos, out object cantidadDNFEmitidos, out object cantidadDFEmitidos, out object ultimoDocFiscalBC, out object ultimoDocFiscalA, out object montoVentasDocFiscal, out object montoIVADocFiscal, out object montoImpInternosDocFiscal, out object montoPercepcionesDocFiscal, out object montoIVANoInscriptoDocFiscal, out object ultimaNotaCreditoBC, out object ultimaNotaCreditoA, out object montoVentasNotaCredito, out object montoIVANotaCredito, out object montoImpInternosNotaCredito, out object montoPercepcionesNotaCredito, out object montoIVANoInscriptoNotaCredito, out object ultimoRemito, out object cantidadNCCanceladas, out object cantidadDFBCEmitidos, out object cantidadDFAEmitidos, out object cantidadNCBCEmitidas, out object cantidadNCAEmitidas) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ReporteZ", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -2479,7 +2479,7 @@ namespace AxFiscalPrinterLib {
         /// Same 25-slot layout as ReporteZ, aimed at the ReporteX COM method.
         /// </summary>
         public virtual void ReporteX() {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ReporteX", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -2517,7 +2517,7 @@ namespace AxFiscalPrinterLib {
         /// Same 25 outs as ReporteZ, except that the first is numeroReporteX instead of numeroZeta.
         /// </summary>
         public virtual void ReporteX(out object numeroReporteX, out object cantidadDFCancelados, out object cantidadDNFHEmitidos, out object cantidadDNFEmitidos, out object cantidadDFEmitidos, out object ultimoDocFiscalBC, out object ultimoDocFiscalA, out object montoVentasDocFiscal, out object montoIVADocFiscal, out object montoImpInternosDocFiscal, out object montoPercepcionesDocFiscal, out object montoIVANoInscriptoDocFiscal, out object ultimaNotaCreditoBC, out object ultimaNotaCreditoA, out object montoVentasNotaCredito, out object montoIVANotaCredito, out object montoImpInternosNotaCredito, out object montoPercepcionesNotaCredito, out object montoIVANoInscriptoNotaCredito, out object ultimoRemito, out object cantidadNCCanceladas, out object cantidadDFBCEmitidos, out object cantidadDFAEmitidos, out object cantidadNCBCEmitidas, out object cantidadNCAEmitidas) {
-            if ((this.ocx == null))
+            if (this.ocx == null)
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ReporteX", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
@@ -2537,7 +2537,7 @@ namespace AxFiscalPrinterLib {
             }
             catch (System.NotSupportedException)
             {
-                if ((this.ocx == null))
+                if (this.ocx == null)
                 {
                     this.AttachInterfaces();
                 }
@@ -2591,7 +2591,7 @@ namespace AxFiscalPrinterLib {
                 // the exception is discarded and ocx stays null. Every member then throws
                 // InvalidActiveXStateException.
                 // Under Mono GetOcx is always null (no COM), so the class is made by ProgId instead.
-                this.ocx = ((FiscalPrinterLib.IFiscal)(this.GetOcx() ?? Microsoft.VisualBasic.Interaction.CreateObject("FiscalPrinterLib.DALRALOR")));
+                this.ocx = (FiscalPrinterLib.IFiscal)(this.GetOcx() ?? Microsoft.VisualBasic.Interaction.CreateObject("FiscalPrinterLib.DALRALOR"));
             }
             catch (System.Exception)
             {
@@ -2605,7 +2605,7 @@ namespace AxFiscalPrinterLib {
         /// not replaced with this control.
         /// </summary>
         internal void RaiseOnImpresoraNoResponde(object sender, _FiscalEvents_ImpresoraNoRespondeEvent e) {
-            if ((this.ImpresoraNoResponde != null))
+            if (this.ImpresoraNoResponde != null)
             {
                 this.ImpresoraNoResponde(sender, e);
             }
@@ -2616,7 +2616,7 @@ namespace AxFiscalPrinterLib {
         /// the call does nothing.
         /// </summary>
         internal void RaiseOnEventoImpresora(object sender, _FiscalEvents_EventoImpresoraEvent e) {
-            if ((this.EventoImpresora != null))
+            if (this.EventoImpresora != null)
             {
                 this.EventoImpresora(sender, e);
             }
@@ -2627,7 +2627,7 @@ namespace AxFiscalPrinterLib {
         /// through.
         /// </summary>
         internal void RaiseOnEventoFiscal(object sender, _FiscalEvents_EventoFiscalEvent e) {
-            if ((this.EventoFiscal != null))
+            if (this.EventoFiscal != null)
             {
                 this.EventoFiscal(sender, e);
             }
@@ -2637,7 +2637,7 @@ namespace AxFiscalPrinterLib {
         /// Forwards to ErrorImpresora subscribers, if any, with the given sender and arguments.
         /// </summary>
         internal void RaiseOnErrorImpresora(object sender, _FiscalEvents_ErrorImpresoraEvent e) {
-            if ((this.ErrorImpresora != null))
+            if (this.ErrorImpresora != null)
             {
                 this.ErrorImpresora(sender, e);
             }
@@ -2648,7 +2648,7 @@ namespace AxFiscalPrinterLib {
         /// CajonAbierto property.
         /// </summary>
         internal void RaiseOnEventoCajon(object sender, _FiscalEvents_EventoCajonEvent e) {
-            if ((this.EventoCajon != null))
+            if (this.EventoCajon != null)
             {
                 this.EventoCajon(sender, e);
             }
@@ -2658,7 +2658,7 @@ namespace AxFiscalPrinterLib {
         /// Forwards to ErrorFiscal subscribers, if any, unchanged.
         /// </summary>
         internal void RaiseOnErrorFiscal(object sender, _FiscalEvents_ErrorFiscalEvent e) {
-            if ((this.ErrorFiscal != null))
+            if (this.ErrorFiscal != null)
             {
                 this.ErrorFiscal(sender, e);
             }
@@ -2668,7 +2668,7 @@ namespace AxFiscalPrinterLib {
         /// Uses plain System.EventArgs because ImpresoraOcupada carries no data of its own.
         /// </summary>
         internal void RaiseOnImpresoraOcupada(object sender, System.EventArgs e) {
-            if ((this.ImpresoraOcupada != null))
+            if (this.ImpresoraOcupada != null)
             {
                 this.ImpresoraOcupada(sender, e);
             }
@@ -2678,7 +2678,7 @@ namespace AxFiscalPrinterLib {
         /// Uses plain System.EventArgs as well. It does not touch the HuboFaltaPapel property.
         /// </summary>
         internal void RaiseOnFaltaPapel(object sender, System.EventArgs e) {
-            if ((this.FaltaPapel != null))
+            if (this.FaltaPapel != null)
             {
                 this.FaltaPapel(sender, e);
             }
@@ -2688,7 +2688,7 @@ namespace AxFiscalPrinterLib {
         /// Forwards ProgresoDeteccion arguments to subscribers, if any.
         /// </summary>
         internal void RaiseOnProgresoDeteccion(object sender, _FiscalEvents_ProgresoDeteccionEvent e) {
-            if ((this.ProgresoDeteccion != null))
+            if (this.ProgresoDeteccion != null)
             {
                 this.ProgresoDeteccion(sender, e);
             }
@@ -2698,7 +2698,7 @@ namespace AxFiscalPrinterLib {
         /// Plain System.EventArgs signal to ImpresoraOK subscribers, if any.
         /// </summary>
         internal void RaiseOnImpresoraOK(object sender, System.EventArgs e) {
-            if ((this.ImpresoraOK != null))
+            if (this.ImpresoraOK != null)
             {
                 this.ImpresoraOK(sender, e);
             }
