@@ -780,7 +780,7 @@ Public Class frmPrincipalWSbfe
                         Me.Cursor = Cursors.Default
                     End If
 
-                    clsUtilidades.Commint()
+                    clsUtilidades.Commit()
                     clsUtilidades.closeConection()
                     reloj.Enabled = True
                     Exit Function
@@ -1026,7 +1026,7 @@ Public Class frmPrincipalWSbfe
                             Me.Cursor = Cursors.Default
                         End If
 
-                        clsUtilidades.Commint()
+                        clsUtilidades.Commit()
                         clsUtilidades.closeConection()
                         reloj.Enabled = True
                         Exit Function
@@ -1102,7 +1102,7 @@ Public Class frmPrincipalWSbfe
                                 Me.Cursor = Cursors.Default
                             End If
 
-                            clsUtilidades.Commint()
+                            clsUtilidades.Commit()
                             clsUtilidades.closeConection()
                             reloj.Enabled = True
                         Case "R"
@@ -1116,7 +1116,7 @@ Public Class frmPrincipalWSbfe
                                 Me.Cursor = Cursors.Default
                             End If
 
-                            clsUtilidades.Commint()
+                            clsUtilidades.Commit()
                             clsUtilidades.closeConection()
                             reloj.Enabled = True
                     End Select

@@ -622,7 +622,7 @@ Public Class frmPrincipalWSbfeOLD
             If CBool(clsComprobante_Venta.getrequiere_cuit()) = True Then
                 If esCUITValido(clsComprobante_Venta.getdoc_cliente().Trim()) = False Then
                     lblInfo.Text = lblInfo.Text & DateTime.Now & "Error en el CUIT del Cliente!!" & vbNewLine
-                    ' Recorded outcomes are wrapped in openConection, Begin, Commint and
+                    ' Recorded outcomes are wrapped in openConection, Begin, Commit and
                     ' closeConection; the same sequence is repeated for each outcome below.
                     clsUtilidades.openConection()
                     clsUtilidades.Begin()
@@ -630,7 +630,7 @@ Public Class frmPrincipalWSbfeOLD
                         MessageBox.Show(Global_MensajeErrorTransaccion, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Cursor = Cursors.Default
                     End If
-                    clsUtilidades.Commint()
+                    clsUtilidades.Commit()
                     clsUtilidades.closeConection()
                     reloj.Enabled = True
                     Exit Function
@@ -819,7 +819,7 @@ Public Class frmPrincipalWSbfeOLD
                             MessageBox.Show(Global_MensajeErrorTransaccion, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                             Cursor = Cursors.Default
                         End If
-                        clsUtilidades.Commint()
+                        clsUtilidades.Commit()
                         clsUtilidades.closeConection()
                         reloj.Enabled = True
                         Exit Function
@@ -836,7 +836,7 @@ Public Class frmPrincipalWSbfeOLD
                             MessageBox.Show(Global_MensajeErrorTransaccion, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                             Cursor = Cursors.Default
                         End If
-                        clsUtilidades.Commint()
+                        clsUtilidades.Commit()
                         clsUtilidades.closeConection()
                         reloj.Enabled = True
                         Exit Function
@@ -922,7 +922,7 @@ Public Class frmPrincipalWSbfeOLD
                             MessageBox.Show(Global_MensajeErrorTransaccion, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                             Cursor = Cursors.Default
                         End If
-                        clsUtilidades.Commint()
+                        clsUtilidades.Commit()
                         clsUtilidades.closeConection()
                         reloj.Enabled = True
                         Exit Function
@@ -933,7 +933,7 @@ Public Class frmPrincipalWSbfeOLD
                             MessageBox.Show(Global_MensajeErrorTransaccion, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                             Cursor = Cursors.Default
                         End If
-                        clsUtilidades.Commint()
+                        clsUtilidades.Commit()
                         clsUtilidades.closeConection()
                         reloj.Enabled = True
                         Exit Function

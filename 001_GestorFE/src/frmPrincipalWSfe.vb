@@ -766,7 +766,7 @@ Public Class frmPrincipalWSfe
                         Me.Cursor = Cursors.Default
                     End If
                     Rem FinTransaccion
-                    clsUtilidades.Commint()
+                    clsUtilidades.Commit()
                     clsUtilidades.closeConection()
                     reloj.Enabled = True
                     GoTo salir
@@ -1057,7 +1057,7 @@ Public Class frmPrincipalWSfe
                                 Me.Cursor = Cursors.Default
                             End If
                             Rem FinTransaccion
-                            clsUtilidades.Commint()
+                            clsUtilidades.Commit()
                             clsUtilidades.closeConection()
 
                             reloj.Enabled = True
@@ -1139,7 +1139,7 @@ Public Class frmPrincipalWSfe
                                     escribirArchivoRegistroActividadesTXT(CStr(DateTime.Now) + " Actualizado en Base: Número de Comprobante." + vbNewLine)
                                 End If
                                 Rem FinTransaccion
-                                clsUtilidades.Commint()
+                                clsUtilidades.Commit()
                                 clsUtilidades.closeConection()
 
                                 reloj.Enabled = True
@@ -1155,7 +1155,7 @@ Public Class frmPrincipalWSfe
                                     Me.Cursor = Cursors.Default
                                 End If
                                 Rem FinTransaccion
-                                clsUtilidades.Commint()
+                                clsUtilidades.Commit()
                                 clsUtilidades.closeConection()
                                 reloj.Enabled = True
                                 GoTo salir
@@ -1168,7 +1168,7 @@ Public Class frmPrincipalWSfe
 
             Catch excepcionEventos As Exception
                 ' Rolls back and closes any transaction opened above, for example when an update
-                ' throws between Begin and Commint.
+                ' throws between Begin and Commit.
                 lblInfo.Text = lblInfo.Text + CStr(DateTime.Now) + "Error Evento: " + excepcionEventos.Message + vbNewLine
 
                 clsUtilidades.Rollback()

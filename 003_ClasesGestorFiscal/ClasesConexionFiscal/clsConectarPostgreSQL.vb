@@ -35,9 +35,9 @@ Public Class clsConectarPostgreSQL
   End Sub
 
   ''' <summary>
-  ''' Commint and Rollback do nothing when no transaction is open on this connection.
+  ''' Commit and Rollback do nothing when no transaction is open on this connection.
   ''' </summary>
-  Public Sub Commint()
+  Public Sub Commit()
     If transaccion IsNot Nothing Then transaccion.Commit()
     transaccion = Nothing
   End Sub

@@ -37,7 +37,7 @@ Public Class clsUtilidades
 
   ''' <summary>
   ''' These wrappers act on whatever instance conPostgreSQL holds now. Any method here that creates
-  ''' a new one replaces it, so make no such calls between Begin and Commint or Rollback.
+  ''' a new one replaces it, so make no such calls between Begin and Commit or Rollback.
   ''' </summary>
   Public Sub openConection()
     conPostgreSQL.openConection()
@@ -51,8 +51,8 @@ Public Class clsUtilidades
     conPostgreSQL.Begin()
   End Sub
 
-  Public Sub Commint()
-    conPostgreSQL.Commint()
+  Public Sub Commit()
+    conPostgreSQL.Commit()
   End Sub
 
   Public Sub Rollback()
