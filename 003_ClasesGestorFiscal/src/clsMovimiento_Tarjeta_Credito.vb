@@ -206,7 +206,7 @@ Public Class clsMovimiento_Tarjeta_Credito
     End Function
     
     Public Function getobs_movimiento_tarjeta_credito() As String
-        getobs_movimiento_tarjeta_credito = CStr(v_obs_movimiento_tarjeta_credito)
+        getobs_movimiento_tarjeta_credito = v_obs_movimiento_tarjeta_credito
     End Function
 
     ''' <summary>
@@ -217,7 +217,7 @@ Public Class clsMovimiento_Tarjeta_Credito
     End Function
     
     Public Function getdes_tarjeta_credito() As String
-        getdes_tarjeta_credito = CStr(v_des_tarjeta_credito)
+        getdes_tarjeta_credito = v_des_tarjeta_credito
     End Function
     
     ''' <summary>

@@ -9,9 +9,7 @@ Module mdlClasesGestorFiscal
   ''' which file is read.
   ''' </summary>
   Public Function GetArchivoConfigINI() As String
-    Dim auxDir As String = System.IO.Directory.GetCurrentDirectory
-
-    GetArchivoConfigINI = auxDir & "\config.ini"
+    GetArchivoConfigINI = System.IO.Directory.GetCurrentDirectory & "\config.ini"
   End Function
 
 

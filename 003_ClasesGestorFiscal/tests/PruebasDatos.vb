@@ -37,10 +37,10 @@ Public Class PruebasDatos
       Assert.Equal(2, items.Rows.Count)
       Dim totales As New clsItems_Comprobantes_Ventas
       ' 2 x 100 at 21% and 1 x 50 at 10.5% plus 4 of internal taxes.
-      Assert.Equal(250.0, CDbl(totales.getImporteNetoComprobante(id)), 6)
-      Assert.Equal(47.25, CDbl(totales.getImporteTotalIVA(id)), 6)
-      Assert.Equal(301.25, CDbl(totales.getImporteTotalComprobante(id)), 6)
-      Assert.Equal(4.0, CDbl(totales.getImporteTotalNoGravado(id)), 6)
+      Assert.Equal(250.0, totales.getImporteNetoComprobante(id), 6)
+      Assert.Equal(47.25, totales.getImporteTotalIVA(id), 6)
+      Assert.Equal(301.25, totales.getImporteTotalComprobante(id), 6)
+      Assert.Equal(4.0, totales.getImporteTotalNoGravado(id), 6)
     Finally
       BorrarFactura(id)
     End Try
@@ -262,7 +262,7 @@ Public Class PruebasDatos
       Assert.Equal("firma", leido.getsign())
       Assert.Equal(servicio, leido.getservicio())
       Assert.Equal(New DateTime(2024, 1, 2, 10, 0, 0), CDate(leido.getexpirationTime()))
-      Assert.Equal("1", CStr(leido.getnro_punto_venta()))
+      Assert.Equal("1", leido.getnro_punto_venta())
 
       ' Another point of sale stores a later ticket of the service: each finds its own.
       Guardar(ta, servicio, "2", "token-pv2", "2024-01-04T10:00:00")
