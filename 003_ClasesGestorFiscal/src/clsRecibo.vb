@@ -142,7 +142,7 @@ Public Class clsRecibo
 		query &= "r.fk_id_cliente, "
 		query &= "r.fk_id_tipo_recibo, "
 		query &= "c.doc_cliente, "
-		' In PostgreSQL, || returns NULL when any part is NULL, so a blank floor or apartment
+		' In PostgreSQL, || returns NULL when any part is NULL, so a NULL floor or apartment
 		' makes the whole address NULL.
 		query &= "c.calle_cliente "
 		query &= "|| ' ' || "
