@@ -291,9 +291,9 @@ Public Class frmPrincipalWSbfe
         Try
             obtenerDatosDelTicketDeAcceso = False
 
-            Dim objObject As Object = Global_PathArchivos & "\TA.xml"
+            Dim strPathTA As String = Global_PathArchivos & "\TA.xml"
 
-            If FileIO.FileSystem.FileExists(objObject) Then
+            If FileIO.FileSystem.FileExists(strPathTA) Then
 
                 Dim objXmlDocument As New XmlDocument()
                 ' With no resolver, loading the document fetches no external DTDs or entities. The
@@ -301,7 +301,7 @@ Public Class frmPrincipalWSbfe
                 objXmlDocument.XmlResolver = Nothing
 
                 '//Cargamos el XmlDocument
-                objXmlDocument.Load(objObject)
+                objXmlDocument.Load(strPathTA)
 
                 Dim CredentialsXmlNodeList As XmlNodeList
                 ' lectura del archivo
@@ -370,7 +370,7 @@ Public Class frmPrincipalWSbfe
             Else
                 ' A missing file stops the timer and requests no new ticket, unlike a malformed
                 ' file, which does trigger renewal in the Catch.
-                MessageBox.Show("No se encontró el ticket de acceso (Archivo: " + objObject + ").")
+                MessageBox.Show("No se encontró el ticket de acceso (Archivo: " + strPathTA + ").")
                 reloj.Enabled = False
             End If
 
@@ -850,9 +850,9 @@ Public Class frmPrincipalWSbfe
             Dim ArrayCLsItem(dsItems.Tables("TablaMultiple").Rows.Count - 1) As Wsbfe.Item
 
             Dim totalFactura As Double = 0
-            Dim total As Double = 0
+            Dim importeConceptosNoGravados As Double = 0
             Dim importeIVANoGravado As Double = 0
-            Dim importeNoTotal As Double = 0
+            Dim importeTotalIVA As Double = 0
             Dim importeImpuestosInternos As Double = 0
             Dim importeSubtotales As Double = 0
 
@@ -864,38 +864,38 @@ Public Class frmPrincipalWSbfe
                 Case "A"
 
                     totalFactura = Format(Math.Abs(clsItems_Comprobantes_Ventas.getImporteTotalComprobante(clsComprobante_Venta.getid_comprobante_venta)), "0.00")
-                    total = 0
+                    importeConceptosNoGravados = 0
 
                     importeIVANoGravado = Format(Math.Abs(clsItems_Comprobantes_Ventas.getImporteTotalNoGravado(clsComprobante_Venta.getid_comprobante_venta)), "0.00")
-                    ' importeNoTotal holds the IVA total, but the request below never sends it.
-                    importeNoTotal = Format(Math.Abs(clsItems_Comprobantes_Ventas.getImporteTotalIVA(clsComprobante_Venta.getid_comprobante_venta)), "0.00")
+                    ' The request below never sends the IVA total.
+                    importeTotalIVA = Format(Math.Abs(clsItems_Comprobantes_Ventas.getImporteTotalIVA(clsComprobante_Venta.getid_comprobante_venta)), "0.00")
                     importeImpuestosInternos = 0
                     importeSubtotales = Format(Math.Abs(clsItems_Comprobantes_Ventas.getImporteNetoComprobante(clsComprobante_Venta.getid_comprobante_venta)), "0.00")
 
                 Case "M"
 
                     totalFactura = Format(Math.Abs(clsItems_Comprobantes_Ventas.getImporteTotalComprobante(clsComprobante_Venta.getid_comprobante_venta)), "0.00")
-                    total = 0
+                    importeConceptosNoGravados = 0
 
                     importeIVANoGravado = Format(Math.Abs(clsItems_Comprobantes_Ventas.getImporteTotalNoGravado(clsComprobante_Venta.getid_comprobante_venta)), "0.00")
-                    importeNoTotal = Format(Math.Abs(clsItems_Comprobantes_Ventas.getImporteTotalIVA(clsComprobante_Venta.getid_comprobante_venta)), "0.00")
+                    importeTotalIVA = Format(Math.Abs(clsItems_Comprobantes_Ventas.getImporteTotalIVA(clsComprobante_Venta.getid_comprobante_venta)), "0.00")
                     importeImpuestosInternos = 0
                     importeSubtotales = Format(Math.Abs(clsItems_Comprobantes_Ventas.getImporteNetoComprobante(clsComprobante_Venta.getid_comprobante_venta)), "0.00")
 
                 Case "B"
 
                     totalFactura = Format(Math.Abs(clsItems_Comprobantes_Ventas.getImporteTotalComprobante(clsComprobante_Venta.getid_comprobante_venta)), "0.00")
-                    total = 0
+                    importeConceptosNoGravados = 0
 
                     importeIVANoGravado = Format(Math.Abs(clsItems_Comprobantes_Ventas.getImporteTotalNoGravado(clsComprobante_Venta.getid_comprobante_venta)), "0.00")
-                    importeNoTotal = Format(Math.Abs(clsItems_Comprobantes_Ventas.getImporteTotalIVA(clsComprobante_Venta.getid_comprobante_venta)), "0.00")
+                    importeTotalIVA = Format(Math.Abs(clsItems_Comprobantes_Ventas.getImporteTotalIVA(clsComprobante_Venta.getid_comprobante_venta)), "0.00")
                     importeImpuestosInternos = 0
                     importeSubtotales = Format(Math.Abs(clsItems_Comprobantes_Ventas.getImporteNetoComprobante(clsComprobante_Venta.getid_comprobante_venta)), "0.00")
 
             End Select
 
             importeIVANoGravado = Math.Abs(importeIVANoGravado)
-            importeNoTotal = Math.Abs(importeNoTotal)
+            importeTotalIVA = Math.Abs(importeTotalIVA)
             importeSubtotales = Math.Abs(importeSubtotales)
 
             ' One Item is built per row, in row order, matching the array slots.
@@ -949,10 +949,11 @@ Public Class frmPrincipalWSbfe
                 .Cbte_nro = nroFactura
 
 
-                ' Imp_tot_conc always receives 0, because total is never set to anything else.
+                ' Imp_tot_conc always receives 0, because importeConceptosNoGravados is never set
+                ' to anything else.
                 ' Imp_neto gets the net amount and Imp_op_ex the non-taxed amount.
                 .Imp_total = totalFactura
-                .Imp_tot_conc = total
+                .Imp_tot_conc = importeConceptosNoGravados
 
                 .Imp_neto = importeSubtotales
 

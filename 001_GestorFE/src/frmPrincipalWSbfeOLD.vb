@@ -184,16 +184,16 @@ Public Class frmPrincipalWSbfeOLD
             Dim xmlNode As System.Xml.XmlNode
             Dim xmlNodeReclist As System.Xml.XmlNodeList
             Dim xmlNode2 As System.Xml.XmlNode
-            Dim loginTicketRequest As String
-            loginTicketRequest = Global_PathArchivos & "\TA.xml"
+            Dim strPathTA As String
+            strPathTA = Global_PathArchivos & "\TA.xml"
 
-            If FileIO.FileSystem.FileExists(loginTicketRequest) Then
+            If FileIO.FileSystem.FileExists(strPathTA) Then
                 Dim XmlDoc As New Xml.XmlDocument
                 ' With no resolver, DTDs and external entities referenced by the file are not
                 ' fetched.
                 XmlDoc.XmlResolver = Nothing
 
-                XmlDoc.Load(loginTicketRequest)
+                XmlDoc.Load(strPathTA)
                 xmlNodeList = XmlDoc.SelectNodes("/loginTicketResponse/credentials")
                 For Each xmlNode In xmlNodeList
                     ' Child 0 of credentials is read as the token and child 1 as the sign, by
@@ -242,7 +242,7 @@ Public Class frmPrincipalWSbfeOLD
             Else
                 ' Without TA.xml the timer is stopped, so no invoice is sent until a ticket is
                 ' obtained.
-                MessageBox.Show("No se encontró el ticket de acceso (Archivo: " & loginTicketRequest & ").")
+                MessageBox.Show("No se encontró el ticket de acceso (Archivo: " & strPathTA & ").")
                 reloj.Enabled = False
             End If
             lblEstadoProceso.Text = ""
@@ -637,14 +637,14 @@ Public Class frmPrincipalWSbfeOLD
                 End If
             End If
 
-            Dim objUltimoComproComproOK As New Wsbfe.ClsBFE_LastCMP
-            objUltimoComproComproOK.Token = txt_token.Text
-            objUltimoComproComproOK.Sign = txt_sign.Text
-            objUltimoComproComproOK.Cuit = CLng(cbo_cuit.SelectedItem)
+            Dim objLastCMP As New Wsbfe.ClsBFE_LastCMP
+            objLastCMP.Token = txt_token.Text
+            objLastCMP.Sign = txt_sign.Text
+            objLastCMP.Cuit = CLng(cbo_cuit.SelectedItem)
             'Número del Punto de Venta del comprobante a autorizar.
-            objUltimoComproComproOK.Pto_venta = cboSucursales.Text
+            objLastCMP.Pto_venta = cboSucursales.Text
             'Número del Tipo de Comprobante a autorizar 
-            objUltimoComproComproOK.Tipo_cbte = CInt(clsComprobante_Venta.getnro_comprobante_citiventas())
+            objLastCMP.Tipo_cbte = CInt(clsComprobante_Venta.getnro_comprobante_citiventas())
             Dim objUltimoComprobanteObtenido As Wsbfe.BFEResponseLast_CMP
             Dim objComprobanteAAutorizarCbteNro As Long = 0
             Dim objComprobanteAAutorizarID As Long
@@ -655,7 +655,7 @@ Public Class frmPrincipalWSbfeOLD
             Dim i As Integer
 
             Try
-                objUltimoComprobanteObtenido = objWSBFE.BFEGetLast_CMP(objUltimoComproComproOK)
+                objUltimoComprobanteObtenido = objWSBFE.BFEGetLast_CMP(objLastCMP)
                 If Not objUltimoComprobanteObtenido.BFEResult_LastCMP Is Nothing Then
                     ' The next number is the last one the service reports for this point of sale
                     ' and type, plus one; for example, last 41 gives 42. If the service returns no
@@ -847,56 +847,56 @@ Public Class frmPrincipalWSbfeOLD
                 Exit Function
             End Try
 
-            Dim loginTicketRequest As String
-            loginTicketRequest = Global_PathArchivos & "\WSBFE_objBFEResponseAuthorize.xml"
+            Dim strPathRespuesta As String
+            strPathRespuesta = Global_PathArchivos & "\WSBFE_objBFEResponseAuthorize.xml"
 
             ' Without the response file the timer is stopped, so no further invoice is sent until
             ' btnVerificar is clicked.
-            If FileIO.FileSystem.FileExists(loginTicketRequest) Then
+            If FileIO.FileSystem.FileExists(strPathRespuesta) Then
                 Dim XmlDoc As New Xml.XmlDocument
                 XmlDoc.XmlResolver = Nothing
                 XmlDoc.Load(Global_PathArchivos & "\WSBFE_objBFEResponseAuthorize.xml")
                 Dim xmlNode As System.Xml.XmlNode
-                Dim xmlNodeReclist As System.Xml.XmlNode
+                Dim xmlNodeRespuesta As System.Xml.XmlNode
                 ' The response is read back by position from the file just written. The fixed
                 ' indices follow the element order XmlSerializer wrote for the response class, as
                 ' labelled below: 0 ID, 1 CUIT, 2 CAE, 3 CAE due date, 5 result.
-                xmlNodeReclist = XmlDoc.SelectSingleNode("BFEResponseAuthorize")
-                xmlNode = xmlNodeReclist.LastChild
+                xmlNodeRespuesta = XmlDoc.SelectSingleNode("BFEResponseAuthorize")
+                xmlNode = xmlNodeRespuesta.LastChild
 
-                Debug.WriteLine(xmlNodeReclist.ChildNodes.Item(0).FirstChild.InnerText)
-                Debug.WriteLine(xmlNodeReclist.ChildNodes.Item(0).ChildNodes.Item(0).InnerText)
-                Debug.WriteLine(xmlNodeReclist.ChildNodes.Item(0).ChildNodes.Item(1).InnerText)
-                Debug.WriteLine(xmlNodeReclist.ChildNodes.Item(0).ChildNodes.Item(0).InnerText)
-                Debug.WriteLine(xmlNodeReclist.ChildNodes.Item(0).ChildNodes.Item(1).InnerText)
-                Debug.WriteLine(xmlNodeReclist.ChildNodes.Item(0).ChildNodes.Item(0).InnerText)
-                Debug.WriteLine(xmlNodeReclist.ChildNodes.Item(0).ChildNodes.Item(1).InnerText)
+                Debug.WriteLine(xmlNodeRespuesta.ChildNodes.Item(0).FirstChild.InnerText)
+                Debug.WriteLine(xmlNodeRespuesta.ChildNodes.Item(0).ChildNodes.Item(0).InnerText)
+                Debug.WriteLine(xmlNodeRespuesta.ChildNodes.Item(0).ChildNodes.Item(1).InnerText)
+                Debug.WriteLine(xmlNodeRespuesta.ChildNodes.Item(0).ChildNodes.Item(0).InnerText)
+                Debug.WriteLine(xmlNodeRespuesta.ChildNodes.Item(0).ChildNodes.Item(1).InnerText)
+                Debug.WriteLine(xmlNodeRespuesta.ChildNodes.Item(0).ChildNodes.Item(0).InnerText)
+                Debug.WriteLine(xmlNodeRespuesta.ChildNodes.Item(0).ChildNodes.Item(1).InnerText)
 
                 Dim FECAEResponse As Xml.XmlNode
                 FECAEResponse = xmlNode.LastChild
                 lblInfo.Text = lblInfo.Text & DateTime.Now & "DATOS COMPROBANTE" & vbNewLine
-                lblInfo.Text = lblInfo.Text & DateTime.Now & "CUIT: " & xmlNodeReclist.ChildNodes.Item(0).ChildNodes.Item(1).InnerText & vbNewLine
-                Dim strNroDocumento As String = xmlNodeReclist.ChildNodes.Item(0).ChildNodes.Item(0).InnerText
-                lblInfo.Text = lblInfo.Text & DateTime.Now & "ID: " & strNroDocumento & vbNewLine
-                lblInfo.Text = lblInfo.Text & DateTime.Now & "RESULTADO: " & xmlNodeReclist.ChildNodes.Item(0).ChildNodes.Item(5).InnerText & ".  (A=APROBADO, R=RECHAZADO)" & vbNewLine
+                lblInfo.Text = lblInfo.Text & DateTime.Now & "CUIT: " & xmlNodeRespuesta.ChildNodes.Item(0).ChildNodes.Item(1).InnerText & vbNewLine
+                Dim strID As String = xmlNodeRespuesta.ChildNodes.Item(0).ChildNodes.Item(0).InnerText
+                lblInfo.Text = lblInfo.Text & DateTime.Now & "ID: " & strID & vbNewLine
+                lblInfo.Text = lblInfo.Text & DateTime.Now & "RESULTADO: " & xmlNodeRespuesta.ChildNodes.Item(0).ChildNodes.Item(5).InnerText & ".  (A=APROBADO, R=RECHAZADO)" & vbNewLine
                 Dim strCAE, strVencCAE, strObservacion As String
                 ' When the result carries an observation, it and the CAE hour (index 4) are also
                 ' read. Without one the observation is left empty and only the CAE and its due
                 ' date are read.
-                If Not xmlNodeReclist.ChildNodes.Item(0).Item("Obs") Is Nothing Then
-                    strObservacion = xmlNodeReclist.ChildNodes.Item(0).Item("Obs").InnerText
+                If Not xmlNodeRespuesta.ChildNodes.Item(0).Item("Obs") Is Nothing Then
+                    strObservacion = xmlNodeRespuesta.ChildNodes.Item(0).Item("Obs").InnerText
                     lblInfo.Text = lblInfo.Text & DateTime.Now & "OBS: " & strObservacion & vbNewLine
-                    strCAE = xmlNodeReclist.ChildNodes.Item(0).ChildNodes.Item(2).InnerText
+                    strCAE = xmlNodeRespuesta.ChildNodes.Item(0).ChildNodes.Item(2).InnerText
                     lblInfo.Text = lblInfo.Text & DateTime.Now & "CAE: " & strCAE & vbNewLine
-                    strVencCAE = xmlNodeReclist.ChildNodes.Item(0).ChildNodes.Item(3).InnerText
+                    strVencCAE = xmlNodeRespuesta.ChildNodes.Item(0).ChildNodes.Item(3).InnerText
                     lblInfo.Text = lblInfo.Text & DateTime.Now & "VENC. CAE: " & strVencCAE & vbNewLine
-                    Dim strHoraCae As String = xmlNodeReclist.ChildNodes.Item(0).ChildNodes.Item(4).InnerText
+                    Dim strHoraCae As String = xmlNodeRespuesta.ChildNodes.Item(0).ChildNodes.Item(4).InnerText
                     lblInfo.Text = lblInfo.Text & DateTime.Now & "VENC. CAE: " & strHoraCae & vbNewLine
                 Else
                     strObservacion = ""
-                    strCAE = xmlNodeReclist.ChildNodes.Item(0).ChildNodes.Item(2).InnerText
+                    strCAE = xmlNodeRespuesta.ChildNodes.Item(0).ChildNodes.Item(2).InnerText
                     lblInfo.Text = lblInfo.Text & DateTime.Now & "CAE: " & strCAE & vbNewLine
-                    strVencCAE = xmlNodeReclist.ChildNodes.Item(0).ChildNodes.Item(3).InnerText
+                    strVencCAE = xmlNodeRespuesta.ChildNodes.Item(0).ChildNodes.Item(3).InnerText
                     lblInfo.Text = lblInfo.Text & DateTime.Now & "VENC. CAE: " & strVencCAE & vbNewLine
                 End If
 
@@ -939,7 +939,7 @@ Public Class frmPrincipalWSbfeOLD
                         Exit Function
                 End Select
             Else
-                MessageBox.Show("No se encontró el archivo de Respuesta (Archivo: " & loginTicketRequest & ").")
+                MessageBox.Show("No se encontró el archivo de Respuesta (Archivo: " & strPathRespuesta & ").")
                 reloj.Enabled = False
                 Exit Function
             End If

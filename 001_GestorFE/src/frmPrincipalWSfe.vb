@@ -269,7 +269,7 @@ Public Class frmPrincipalWSfe
         Try
             obtenerDatosDelTicketDeAcceso = False
 
-            Dim strPathTA As New Object
+            Dim strPathTA As String
             strPathTA = Global_PathArchivos + "\TA.xml"
             Dim strTA As String
 
@@ -1432,7 +1432,7 @@ salir:
         Try
             obtenerDatosDelTicketDeAccesoPadron = False
 
-            Dim strPathTA As New Object
+            Dim strPathTA As String
             strPathTA = Global_PathArchivos + "\TA.xml"
             Dim strTA As String
 
