@@ -839,7 +839,6 @@ Public Class frmPrincipalWSbfe
 
             Dim dsItems As DataSet = clsItems_Comprobantes_Ventas.getItems_Comprobantes_Ventas_DataSet(idComprobanteVenta)
 
-            Dim cantidadItems As Integer = dsItems.Tables("TablaMultiple").Rows.Count
             Dim item As Integer = 0
 
 

@@ -651,7 +651,6 @@ Public Class frmPrincipalWSbfeOLD
 
             Dim objUltimoIDRetornado As Wsbfe.BFEResponse_LastID
             Dim myDataSetItem As DataSet
-            Dim cantidadIteracionesItem As Integer
             Dim i As Integer
 
             Try
@@ -721,9 +720,6 @@ Public Class frmPrincipalWSbfeOLD
             ' One row per item line of the invoice. The columns read below must exist in
             ' "TablaMultiple".
             myDataSetItem = clsItems_Comprobantes_Ventas.getItems_Comprobantes_Ventas_DataSet(idComprobanteVenta)
-
-            cantidadIteracionesItem = myDataSetItem.Tables("TablaMultiple").Rows.Count
-            i = 0
 
             'Body del mensaje
             Dim objClsBFERequest As New Wsbfe.ClsBFERequest
@@ -856,13 +852,11 @@ Public Class frmPrincipalWSbfeOLD
                 Dim XmlDoc As New Xml.XmlDocument
                 XmlDoc.XmlResolver = Nothing
                 XmlDoc.Load(Global_PathArchivos & "\WSBFE_objBFEResponseAuthorize.xml")
-                Dim xmlNode As System.Xml.XmlNode
                 Dim xmlNodeRespuesta As System.Xml.XmlNode
                 ' The response is read back by position from the file just written. The fixed
                 ' indices follow the element order XmlSerializer wrote for the response class, as
                 ' labelled below: 0 ID, 1 CUIT, 2 CAE, 3 CAE due date, 5 result.
                 xmlNodeRespuesta = XmlDoc.SelectSingleNode("BFEResponseAuthorize")
-                xmlNode = xmlNodeRespuesta.LastChild
 
                 Debug.WriteLine(xmlNodeRespuesta.ChildNodes.Item(0).FirstChild.InnerText)
                 Debug.WriteLine(xmlNodeRespuesta.ChildNodes.Item(0).ChildNodes.Item(0).InnerText)
@@ -872,8 +866,6 @@ Public Class frmPrincipalWSbfeOLD
                 Debug.WriteLine(xmlNodeRespuesta.ChildNodes.Item(0).ChildNodes.Item(0).InnerText)
                 Debug.WriteLine(xmlNodeRespuesta.ChildNodes.Item(0).ChildNodes.Item(1).InnerText)
 
-                Dim FECAEResponse As Xml.XmlNode
-                FECAEResponse = xmlNode.LastChild
                 lblInfo.Text = lblInfo.Text & DateTime.Now & "DATOS COMPROBANTE" & vbNewLine
                 lblInfo.Text = lblInfo.Text & DateTime.Now & "CUIT: " & xmlNodeRespuesta.ChildNodes.Item(0).ChildNodes.Item(1).InnerText & vbNewLine
                 Dim strID As String = xmlNodeRespuesta.ChildNodes.Item(0).ChildNodes.Item(0).InnerText

@@ -693,8 +693,6 @@ Public Class frmPrincipalWSfe
     ''' </summary>
     Private Sub reloj_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles reloj.Tick
         Try
-            Dim resultadoEnvio As Boolean
-
             If verificarExpiracionTA() Then
                 ' The invoice id passed on is read from clsComprobante_Venta right after this
                 ' query, so the two calls must stay in this order.
@@ -708,8 +706,7 @@ Public Class frmPrincipalWSfe
                         ' invalid client CUIT, error, approved and rejected paths. Its other exits
                         ' (failed last-number query, response without header, unexpected
                         ' exceptions) leave polling stopped until a button restarts it.
-                        resultadoEnvio = enviarComprobante(clsComprobante_Venta.getid_comprobante_venta())
-                        If resultadoEnvio = True Then
+                        If enviarComprobante(clsComprobante_Venta.getid_comprobante_venta()) = True Then
                             reloj.Enabled = True
                         End If
                     Else
