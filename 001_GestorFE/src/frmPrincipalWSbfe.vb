@@ -138,13 +138,13 @@ Public Class frmPrincipalWSbfe
             End If
 
             ' The dummy call needs no ticket. AppServer is compared after ToUpper, so "ok" and
-            ' "OK" both count. If AppServer comes back as Nothing, ToString throws and the Catch
+            ' "OK" both count. If AppServer comes back as Nothing, ToUpper throws and the Catch
             ' handles it as a connection failure.
             Dim objBFEDummyResponse As New Wsbfe.DummyResponse
 
             objBFEDummyResponse = objWSBFE.BFEDummy
 
-            If objBFEDummyResponse.AppServer.ToString.ToUpper = "OK" Then
+            If objBFEDummyResponse.AppServer.ToUpper = "OK" Then
                 lblAFIP.Text = "Server AFIP: OK"
                 lblAFIP.Refresh()
                 verificarConexionInternet_AFIP_BaseDatos = True
@@ -791,11 +791,11 @@ Public Class frmPrincipalWSbfe
             objLastCMP.Token = Me.txt_token.Text
             objLastCMP.Sign = Me.txt_sign.Text
             ' This query takes its credentials straight from the controls, not from FEAuthRequest.
-            ' The type code goes through CInt, then CShort, so a value above 32767 overflows into
-            ' the outer Catch.
+            ' The type code goes through CShort, so a value above 32767 overflows into the outer
+            ' Catch.
             objLastCMP.Cuit = CLng(cbo_cuit.SelectedItem)
             objLastCMP.Pto_venta = CInt(cboSucursales.Text)
-            objLastCMP.Tipo_cbte = CShort(CInt(clsComprobante_Venta.getnro_comprobante_citiventas))
+            objLastCMP.Tipo_cbte = CShort(clsComprobante_Venta.getnro_comprobante_citiventas)
 
             Dim objBFEResponseLast_CMP As Wsbfe.BFEResponseLast_CMP
 
@@ -808,7 +808,7 @@ Public Class frmPrincipalWSbfe
                     ' The next number is the last authorised number plus one, so a last number of
                     ' 41 sends 42. If BFEResult_LastCMP is Nothing, nroFactura stays 0 and 0 is
                     ' sent.
-                    nroFactura = CLng(objBFEResponseLast_CMP.BFEResult_LastCMP.Cbte_nro.ToString()) + 1
+                    nroFactura = objBFEResponseLast_CMP.BFEResult_LastCMP.Cbte_nro + 1
                     lblInfo.Text = lblInfo.Text & DateTime.Now & "Comprobante a Autorizar " & nroFactura & vbNewLine
                 End If
 
@@ -939,11 +939,11 @@ Public Class frmPrincipalWSbfe
                     .Nro_doc = CLng(getCUITValido(clsComprobante_Venta.getdoc_cliente.Trim()))
                 End If
 
-                .Tipo_doc = CShort(CInt(clsComprobante_Venta.getcod_tipo_documento()))
+                .Tipo_doc = CShort(clsComprobante_Venta.getcod_tipo_documento())
                 .Zona = 1
                 ' The type code must match the one used in the last-number query, so that
                 ' nroFactura continues that same sequence.
-                .Tipo_cbte = CShort(CLng(clsComprobante_Venta.getnro_comprobante_citiventas))
+                .Tipo_cbte = CShort(clsComprobante_Venta.getnro_comprobante_citiventas)
                 .Punto_vta = CInt(cboSucursales.Text)
                 .Cbte_nro = nroFactura
 

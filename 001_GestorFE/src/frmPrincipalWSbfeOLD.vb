@@ -92,7 +92,7 @@ Public Class frmPrincipalWSbfeOLD
             objDummyResponse = objWSBFE.BFEDummy()
             ' A response without AppServer throws here and goes to the handler, which disables the
             ' buttons.
-            If objDummyResponse.AppServer.ToString.ToUpper = "OK" Then
+            If objDummyResponse.AppServer.ToUpper = "OK" Then
                 verificarConexionInternet_AFIP_BaseDatos = True
                 lblEstado.Text = lblEstado.Text & ", AFIP OK"
                 imgInternetOK.Visible = True
@@ -659,7 +659,7 @@ Public Class frmPrincipalWSbfeOLD
                     ' The next number is the last one the service reports for this point of sale
                     ' and type, plus one; for example, last 41 gives 42. If the service returns no
                     ' result, the number stays 0.
-                    objComprobanteAAutorizarCbteNro = CLng(objUltimoComprobanteObtenido.BFEResult_LastCMP.Cbte_nro.ToString()) + 1
+                    objComprobanteAAutorizarCbteNro = objUltimoComprobanteObtenido.BFEResult_LastCMP.Cbte_nro + 1
 
                     lblInfo.Text = lblInfo.Text & DateTime.Now & "Comprobante a Autorizar " & objComprobanteAAutorizarCbteNro & vbNewLine
                 End If
@@ -695,7 +695,7 @@ Public Class frmPrincipalWSbfeOLD
                     lblInfo.Text = lblInfo.Text & DateTime.Now & "Ultimo ID " & objUltimoIDRetornado.BFEResultGet.Id.ToString() & vbNewLine
                     ' Same rule for the request ID: last 57 gives 58. Without a result the ID
                     ' stays 0.
-                    objComprobanteAAutorizarID = CLng(objUltimoIDRetornado.BFEResultGet.Id.ToString()) + 1
+                    objComprobanteAAutorizarID = objUltimoIDRetornado.BFEResultGet.Id + 1
 
                 End If
                 If Not objUltimoIDRetornado.BFEErr Is Nothing Then

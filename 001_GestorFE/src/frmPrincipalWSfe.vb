@@ -801,7 +801,7 @@ Public Class frmPrincipalWSfe
                     ' of 41 gives 42, which is used as both CbteDesde and CbteHasta. If the
                     ' response is Nothing, the number stays 0, and the Errors check below throws
                     ' into the inner Catch.
-                    numero_factura_a_autorizar = CLng(objFECompUltimoAutorizado.CbteNro.ToString()) + 1
+                    numero_factura_a_autorizar = CLng(objFECompUltimoAutorizado.CbteNro) + 1
                     lblInfo.Text = lblInfo.Text + CStr(DateTime.Now) + "Comprobante a Autorizar " + CStr(numero_factura_a_autorizar) + vbNewLine
                     escribirArchivoRegistroActividadesTXT(CStr(DateTime.Now) + "Comprobante a Autorizar " + CStr(numero_factura_a_autorizar))
                 End If
@@ -1007,7 +1007,7 @@ Public Class frmPrincipalWSfe
                     Dim objCbteAsocAux As New wsfev1.CbteAsoc
                     With objCbteAsocAux
                         .CbteFch = Format(CDate(clsComprobante_Venta.getfec_comprobante_venta()), "yyyy") + Format(CDate(clsComprobante_Venta.getfec_comprobante_venta()), "MM") + Format(CDate(clsComprobante_Venta.getfec_comprobante_venta()), "dd")
-                        .Tipo = CInt(CLng(clsComprobante_Venta.getnro_comprobante_citiventas()))
+                        .Tipo = CInt(clsComprobante_Venta.getnro_comprobante_citiventas())
                         .Cuit = cuit
                         .PtoVta = CInt(clsComprobante_Venta.getnro_suc_comprobante_venta())
                         .Nro = clsComprobante_Venta.getnro_comprobante_venta()

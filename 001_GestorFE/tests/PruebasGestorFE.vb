@@ -65,7 +65,7 @@ Public Class PruebasGestorFE
       Ejecutar(formulario, "reloj_Tick")
       Dim comprobante As New clsComprobante_Venta
       comprobante.getComprobante_Venta(id)
-      Assert.Equal(1L, CLng(comprobante.getnro_comprobante_venta()))
+      Assert.Equal(1L, comprobante.getnro_comprobante_venta())
 
       Dim consulta As New wsfev1.FECompConsultaReq With {.PtoVta = 1, .CbteTipo = 1, .CbteNro = 1}
       Dim respuesta = CType(Privado(formulario, "objWSFEV1"), wsfev1.Service).FECompConsultar(Privado(formulario, "FEAuthRequest"), consulta)
@@ -109,7 +109,7 @@ Public Class PruebasGestorFE
         Ejecutar(formulario, "reloj_Tick")
         Dim comprobante As New clsComprobante_Venta
         comprobante.getComprobante_Venta(id)
-        Assert.Equal(1L, CLng(comprobante.getnro_comprobante_venta()))
+        Assert.Equal(1L, comprobante.getnro_comprobante_venta())
 
         Dim servicio = CType(Privado(formulario, "objWSBFE"), Wsbfe.Service)
         Dim consulta As New Wsbfe.ClsBFEGetCMP With {.Punto_vta = 1, .Tipo_cbte = 1, .Cbte_nro = 1}
@@ -154,7 +154,7 @@ Public Class PruebasGestorFE
         Ejecutar(formulario, "reloj_Tick")
         Dim comprobante As New clsComprobante_Venta
         comprobante.getComprobante_Venta(ids(1))
-        Assert.Equal(1L, CLng(comprobante.getnro_comprobante_venta()))
+        Assert.Equal(1L, comprobante.getnro_comprobante_venta())
         Dim consulta As New Wsbfe.ClsBFEGetCMP With {.Punto_vta = 1, .Tipo_cbte = 1, .Cbte_nro = 1}
         Dim guardado = CType(Privado(formulario, "objWSBFE"), Wsbfe.Service).BFEGetCMP(Privado(formulario, "objClsBFEAuthRequest"), consulta).BFEResultGet
         Assert.Equal(242.0, guardado.Imp_total, 6)
