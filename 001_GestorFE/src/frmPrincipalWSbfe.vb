@@ -424,7 +424,7 @@ Public Class frmPrincipalWSbfe
         Try
             lblInfo.Text = lblInfo.Text & DateTime.Now & "Obteniendo Nuevo Ticket de Acceso." & vbNewLine
 
-            Dim strArg As String = "-s wsbfe "
+            Dim strArg As String = "-s " & DEFAULT_SERVICIO & " "
             strArg = strArg & "-c " & GetArchivoClavePrivada() & " "
             strArg = strArg & "-w " & GetURLWSAAWSDL() & " "
             strArg = strArg & "-v on"
@@ -458,7 +458,7 @@ Public Class frmPrincipalWSbfe
         Dim password As New SecureString
         Dim proxy As String = DEFAULT_PROXY
         Dim proxyUser As String = DEFAULT_PROXY_USER
-        Dim proxyPassword As String = ""
+        Dim proxyPassword As String = DEFAULT_PROXY_PASSWORD
         Dim verbose As Boolean = DEFAULT_VERBOSE
 
         ' Mostrar la ayuda si no se pasan argumentos
@@ -1362,7 +1362,7 @@ Public Class frmPrincipalWSbfe
         Console.WriteLine("") : Console.WriteLine("opciones:")
         Console.WriteLine("")
         Console.WriteLine("  -s servicio      ID del servicio de negocio")
-        Console.WriteLine("                   Valor por defecto: wsbfe")
+        Console.WriteLine("                   Valor por defecto: " & DEFAULT_SERVICIO)
         Console.WriteLine("")
         Console.WriteLine("  -c certificado   Ruta del certificado (con clave privada)")
         Console.WriteLine("                   Valor por defecto: " & GetArchivoCertificado)

@@ -285,7 +285,7 @@ Public Class frmPrincipalWSbfeOLD
             ' The arguments are joined with spaces and split again, so the key path and the WSDL
             ' URL must contain no spaces. An extra token would fall into Case Else and Main would
             ' return -2.
-            strArgumentos = "-s wsbfe "
+            strArgumentos = "-s " & DEFAULT_SERVICIO & " "
             strArgumentos += "-c " & GetArchivoClavePrivada() & " "
             strArgumentos += "-w " & GetURLWSAAWSDL() & " "
             strArgumentos += "-v on"
@@ -310,10 +310,10 @@ Public Class frmPrincipalWSbfeOLD
         Dim Servicio As String = DEFAULT_SERVICIO
         Dim Certificado As String = GetArchivoCertificado()
         Dim PasswordSecureString As SecureString = New SecureString()
-        Dim Proxy As String = Nothing
-        Dim ProxyUser As String = Nothing
-        Dim ProxyPassword As String = ""
-        Dim Verbose As Boolean = True
+        Dim Proxy As String = DEFAULT_PROXY
+        Dim ProxyUser As String = DEFAULT_PROXY_USER
+        Dim ProxyPassword As String = DEFAULT_PROXY_PASSWORD
+        Dim Verbose As Boolean = DEFAULT_VERBOSE
 
         ' Verificar la cantidad de argumentos especificados
         If args.Length = 0 Then

@@ -384,7 +384,7 @@ Public Class frmPrincipalWSfe
         Try
             lblInfo.Text = lblInfo.Text + CStr(DateTime.Now) + "Obteniendo Nuevo Ticket de Acceso. (wsfe)" + vbNewLine
 
-            Dim myArgs As String = "-s wsfe "
+            Dim myArgs As String = "-s " + DEFAULT_SERVICIO + " "
             ' The -c value is the private-key file from configuration. In Main it replaces
             ' GetArchivoCertificado as the signing certificate path.
             myArgs = myArgs + "-c " + GetArchivoClavePrivada() + " "
