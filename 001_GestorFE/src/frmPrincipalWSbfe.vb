@@ -1277,7 +1277,7 @@ Public Class frmPrincipalWSbfe
     ''' <summary>
     ''' Queries one voucher by point of sale, type code from the combo value, and number, which the
     ''' designer caps at 10,000,000. The response is saved to a file, and errors and events are
-    ''' shown in message boxes. The timer restarts afterwards either way.
+    ''' shown in message boxes. The timer restarts afterwards, unless building the request throws.
     ''' </summary>
     Private Sub btnBuscarComprobante_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBuscarComprobante.Click
 

@@ -44,7 +44,7 @@ Public Class frmPrincipalWSbfeOLD
 
     ''' <summary>
     ''' Returns True only when the AFIP dummy call answers "OK". boolConectado, which lets
-    ''' reloj_Tick send, depends only on the point-of-sale list being non-empty.
+    ''' reloj_Tick send, depends on the ping and on the point-of-sale list being non-empty.
     ''' </summary>
     Private Function verificarConexionInternet_AFIP_BaseDatos() As Boolean
         Try

@@ -223,8 +223,8 @@ Public Class frmPrincipalWSfe
 
                 Else
                     ' This path does not enable reloj when it succeeds. Polling starts only if the
-                    ' file path triggers a renewal whose database reload succeeds, or when the
-                    ' user presses a button.
+                    ' file path triggers a renewal whose database reload succeeds, if the registry
+                    ' ticket below is found, or when the user presses a button.
                     obtenerDatosDelTicketDeAcceso()
 
                 End If
